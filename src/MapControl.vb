@@ -666,6 +666,40 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
         End If
     End Function
 
+    ''' <summary>
+    ''' Loads a map file into a new map. With PromptFiles, a missing layer file asks the user
+    ''' (see Com_LayerFileNotFound); without it, missing layers are skipped.
+    ''' </summary>
+    Public Function Open(ByVal MapFile As String, ByVal PromptFiles As Boolean) As Boolean
+        Try
+            Me.Close()
+            myPromptFiles = If(PromptFiles, DialogResult.None, DialogResult.No)
+            If Not Com.LoadMap(MapFile) Then Return False
+            Me.myMapFile = MapFile
+            With Com.ZoomExtent
+                Me.myDisplay.SetDisplayExtent(.xMin, .yMin, .xMax, .yMax)
+            End With
+            ' The reverse of Save: legend 1 is the legend, 2 and 3 the title and subtitle.
+            OpenOverlay(Me.myLegend, Com.Legends.Item(1))
+            OpenOverlay(Me.myTitle(0), Com.Legends.Item(2))
+            OpenOverlay(Me.myTitle(1), Com.Legends.Item(3))
+            RaiseEvent MapChanged(Me, Nothing)
+            Return True
+        Catch ex As Exception
+            RaiseMapException(Me, ex)
+        End Try
+    End Function
+
+    Private Sub OpenOverlay(ByVal ctrl As Control, ByVal l As CLegend)
+        If ctrl Is Nothing Then Exit Sub
+        ctrl.Location = New Point(Me.myDisplay.XToPixel(l.Left), Me.myDisplay.YToPixel(l.Top))
+        ctrl.Text = l.Caption
+        ctrl.Enabled = l.Visible
+        ctrl.Visible = l.Visible
+        ctrl.BackColor = ColorTranslator.FromOle(l.BackColor)
+        ctrl.Font = Draberio.MapControl.Map.Utility.GetFont(l.Font, GraphicsUnit.Point)
+    End Sub
+
     Public Function Save(ByVal MapFile As String) As Boolean
         Dim Path As String
 

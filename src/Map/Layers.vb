@@ -254,6 +254,21 @@ Partial Public NotInheritable Class Layers
     Public Function Import(ByVal FileName As String) As Layer
         Return Import(FileName, Nothing, Nothing, Nothing, True, True, True, Nothing, Nothing)
     End Function
+
+    ''' <summary>
+    ''' Converts shape data into an MPL layer file through the engine's importer and adds it. Empty
+    ''' fields give unique IDs and blank names; the output file defaults to the source's name with
+    ''' ".mpl"; projections are converted only when both are given.
+    ''' </summary>
+    Public Function Import(ByVal FileName As String, ByVal IDField As String, ByVal NameField As String, ByVal OutputFile As String, ByVal Points As Boolean, ByVal Lines As Boolean, ByVal Polygons As Boolean, ByVal InputProjection As String, ByVal OutputProjection As String) As Layer
+        If OutputFile Is Nothing OrElse OutputFile.Length = 0 Then OutputFile = Path.ChangeExtension(FileName, ".mpl")
+        Dim imp As New CImportClass
+        imp.FileOpen(FileName)
+        Dim ok As Boolean = imp.Convert(OutputFile, IDField, NameField, False, Points, Lines, Polygons, True, InputProjection, OutputProjection)
+        imp.FileClose()
+        If Not ok Then Return Nothing
+        Return Add(OutputFile)
+    End Function
 End Class
 
 

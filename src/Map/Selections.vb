@@ -107,6 +107,23 @@ Partial Public NotInheritable Class Selections
         End Try
     End Function
 
+    ''' <summary>
+    ''' Selects the features with this ID on the layer at a zero-based index; True when any was
+    ''' found.
+    ''' </summary>
+    Public Function SelectByID(ByVal LayerIndex As Integer, ByVal ID As String) As Boolean
+        If myHighLight Then myControl.MapDisplay.Restore()
+        Com = myControl.Com.Selections
+        Return myControl.Com.SelectByID(LayerIndex + 1, ID) > 0
+    End Function
+
+    ''' <summary>The selection at a zero-based index.</summary>
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Selection
+        Get
+            Return New Selection(Com.Item(Index + 1))
+        End Get
+    End Property
+
     '-----------------------------------------------------------------------------
     ' Methode    : SelectByPoint
     '-----------------------------------------------------------------------------
