@@ -1,0 +1,71 @@
+Imports NetTopologySuite.Features
+Imports NetTopologySuite.Geometries
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>What the tests share: a form hosting a MapControl, test data they make, and closing modal boxes.</summary>
+Public Module Helpers
+    ''' <summary>Runs action while a timer closes each modal form that opens (first calling onOpen with it), and returns those forms' titles.</summary>
+    Public Function Dismissing(ByVal action As Action, Optional ByVal onOpen As Action(Of Form) = Nothing) As List(Of String)
+        Dim titles As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                       If f.Modal AndAlso Not titles.Contains(f.Text & "#" & f.GetHashCode) Then
+                                           titles.Add(f.Text & "#" & f.GetHashCode)
+                                           If onOpen IsNot Nothing Then onOpen(f)
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return titles.Select(Function(s) s.Substring(0, s.LastIndexOf("#"c))).ToList
+    End Function
+
+    ''' <summary>A shown form with a MapControl docked in it (the trial warning dismissed).</summary>
+    Public Function NewMap(Optional ByVal width As Integer = 400, Optional ByVal height As Integer = 300) As MapControl
+        Dim map As MapControl = Nothing
+        Dismissing(Sub() map = New MapControl)
+        Dim f As New Form With {.ClientSize = New Size(width, height)}
+        map.Dock = DockStyle.Fill
+        f.Controls.Add(map)
+        f.Show()
+        Application.DoEvents()
+        Return map
+    End Function
+
+    Public ReadOnly TempDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "mapcontrol-tests-" & Guid.NewGuid.ToString("N"))).FullName
+
+    ''' <summary>Writes a shapefile (.shp, .shx, .dbf) of geometries with ID and NAME fields.</summary>
+    Public Function MakeShapefile(ByVal name As String, ByVal ParamArray geometries() As Geometry) As String
+        Dim file As String = Path.Combine(TempDir, name & ".shp")
+        Dim features = geometries.Select(Function(g, i) CType(New Feature(g, New AttributesTable(New Dictionary(Of String, Object) From {{"ID", CStr(i + 1)}, {"NAME", name & (i + 1)}, {"VALUE", CDbl((i + 1) * 10)}})), IFeature))
+        NetTopologySuite.IO.Esri.Shapefile.WriteAllFeatures(features, file)
+        Return file
+    End Function
+
+    Public Function Square(ByVal x As Double, ByVal y As Double, ByVal size As Double) As Geometry
+        Dim f As New GeometryFactory
+        Return f.CreatePolygon({New Coordinate(x, y), New Coordinate(x + size, y), New Coordinate(x + size, y + size), New Coordinate(x, y + size), New Coordinate(x, y)})
+    End Function
+
+    Public Function Pt(ByVal x As Double, ByVal y As Double) As Geometry
+        Return New GeometryFactory().CreatePoint(New Coordinate(x, y))
+    End Function
+
+    ''' <summary>Two squares side by side, 0..100 x 0..50.</summary>
+    Public Function Polygons() As String
+        Return MakeShapefile("polygons", Square(0, 0, 50), Square(50, 0, 50))
+    End Function
+
+    Public Function Points() As String
+        Return MakeShapefile("points", Pt(10, 10), Pt(90, 40), Pt(60, 25))
+    End Function
+
+    ''' <summary>The canvas bitmap of the control.</summary>
+    Public Function CanvasImage(ByVal map As MapControl) As Bitmap
+        Return CType(CType(map.MapCanvas, PictureBox).Image, Bitmap)
+    End Function
+End Module
