@@ -617,7 +617,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                 bmp = New Bitmap(100, 100, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 gr = Graphics.FromImage(bmp)
                 LegendDC = gr.GetHdc
-                lgd.GetLegendExtent(LegendDC.ToInt32, LegendWidth, LegendHeight)
+                lgd.GetLegendExtent(LegendDC.ToInt64, LegendWidth, LegendHeight)
                 gr.ReleaseHdc(LegendDC)
                 gr.Dispose()
                 bmp.Dispose()
@@ -625,7 +625,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                 bmp = New Bitmap(LegendWidth, LegendHeight, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 gr = Graphics.FromImage(bmp)
                 LegendDC = gr.GetHdc
-                lgd.DrawLegend(LegendDC.ToInt32, 0, 0)
+                lgd.DrawLegend(LegendDC.ToInt64, 0, 0)
                 gr.ReleaseHdc(LegendDC)
                 gr.Dispose()
                 Com.Legends.Item(1).Caption = Caption
@@ -1517,7 +1517,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             Legend.Font = Me.Font
             gr = Legend.CreateGraphics
             LegendDC = gr.GetHdc
-            lgd.GetLegendExtent(LegendDC.ToInt32, LegendWidth, LegendHeight)
+            lgd.GetLegendExtent(LegendDC.ToInt64, LegendWidth, LegendHeight)
             gr.ReleaseHdc(LegendDC)
             gr.Dispose()
             ' The legend control is sized one pixel smaller than the measured legend extent on
@@ -1533,7 +1533,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             Com.Legends.Item(1).BorderStyle = 0
             gr = Graphics.FromImage(Legend.Image)
             LegendDC = gr.GetHdc
-            lgd.DrawLegend(LegendDC.ToInt32, 0, 0)
+            lgd.DrawLegend(LegendDC.ToInt64, 0, 0)
             lgd = Nothing
             gr.ReleaseHdc(LegendDC)
             gr.Dispose()

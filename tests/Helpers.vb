@@ -14,6 +14,8 @@ Public Module Helpers
                                        If f.Modal AndAlso Not titles.Contains(f.Text & "#" & f.GetHashCode) Then
                                            titles.Add(f.Text & "#" & f.GetHashCode)
                                            If onOpen IsNot Nothing Then onOpen(f)
+                                           ' Mono validates disabled boxes too on closing, which some dialogs refuse while empty.
+                                           AddHandler f.FormClosing, Sub(s2, e2) e2.Cancel = False
                                            f.Close()
                                        End If
                                    Next

@@ -452,6 +452,37 @@ Public NotInheritable Class Display : Implements IDisposable
     End Try
   End Sub
 
+  Public Sub Export(ByVal Width As Integer, ByVal Height As Integer, ByVal FileName As String)
+    '<summary>Draws the map at Width x Height pixels into a picture file in the format of its extension (bmp, gif, png, jpg, tif).</summary>
+    Try
+      Dim format As Imaging.ImageFormat
+      Select Case IO.Path.GetExtension(FileName).ToLower
+        Case ".bmp" : format = Imaging.ImageFormat.Bmp
+        Case ".gif" : format = Imaging.ImageFormat.Gif
+        Case ".jpg", ".jpeg" : format = Imaging.ImageFormat.Jpeg
+        Case ".tif", ".tiff" : format = Imaging.ImageFormat.Tiff
+        Case Else : format = Imaging.ImageFormat.Png
+      End Select
+      Dim e As Extent = DisplayExtent
+      With myControl.Com
+        .Display.CreateDisplay(Width, Height)
+        .Display.SetDisplay(e.XMin, e.YMin, e.XMax, e.YMax, 0, 0, Width, Height)
+        .Redraw(True)
+        Using b As Bitmap = Bitmap.FromHbitmap(New IntPtr(.Display.hBitmap))
+          b.Save(FileName, format)
+        End Using
+        ' The control's own display is put back, drawn again at the control's size.
+        .Display.CreateDisplay(myRectangle.Width, myRectangle.Height)
+        .Display.SetDisplay(e.XMin, e.YMin, e.XMax, e.YMax, 0, 0, myRectangle.Width, myRectangle.Height)
+        .Redraw(True)
+      End With
+    Catch ex As Exception
+      If myControl IsNot Nothing Then
+        myControl.RaiseMapException(Me, ex)
+      End If
+    End Try
+  End Sub
+
   Public Sub Refresh()
     myControl.Refresh()
   End Sub

@@ -478,7 +478,7 @@ Public NotInheritable Class Layer
             ' draw while its HDC is held.
             g.Clear(Color)
             Dim hdc As IntPtr = g.GetHdc()
-            l.DrawLegend(hdc.ToInt32, Position.X, Position.Y, GraphicSize.Width, GraphicSize.Height, 0, 3)
+            l.DrawLegend(hdc.ToInt64, Position.X, Position.Y, GraphicSize.Width, GraphicSize.Height, 0, 3)
             ' The HDC must be released before disposing the Graphics and handing out the bitmap,
             ' so the engine's drawing ends up in it.
             g.ReleaseHdc(hdc)
@@ -487,6 +487,58 @@ Public NotInheritable Class Layer
         End If
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' Linienstil, -farbe und -stärke (negativ: Pixel); kept by the engine layer's Line, colours
+    ''' as OLE colours.
+    ''' </summary>
+    Public Property LineStyle() As LineStyles
+        Get
+            Return CType(Com.Line.Style, LineStyles)
+        End Get
+        Set(ByVal Value As LineStyles)
+            Com.Line.Style = Value
+        End Set
+    End Property
+
+    Public Property LineColor() As Color
+        Get
+            Return ColorTranslator.FromOle(Com.Line.Color)
+        End Get
+        Set(ByVal Value As Color)
+            Com.Line.Color = ColorTranslator.ToOle(Value)
+        End Set
+    End Property
+
+    Public Property LineSize() As Double
+        Get
+            Return Com.Line.Width
+        End Get
+        Set(ByVal Value As Double)
+            Com.Line.Width = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Füllstil und -farbe; kept by the engine layer's Fill.
+    ''' </summary>
+    Public Property FillStyle() As FillStyles
+        Get
+            Return CType(Com.Fill.Style, FillStyles)
+        End Get
+        Set(ByVal Value As FillStyles)
+            Com.Fill.Style = Value
+        End Set
+    End Property
+
+    Public Property FillColor() As Color
+        Get
+            Return ColorTranslator.FromOle(Com.Fill.Color)
+        End Get
+        Set(ByVal Value As Color)
+            Com.Fill.Color = ColorTranslator.ToOle(Value)
+        End Set
+    End Property
 
     ''' <summary>
     ''' gibt das Punktsymbol des Layers zurück

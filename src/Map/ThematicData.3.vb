@@ -50,10 +50,13 @@ Namespace Map
                 End Set
             End Property
 
-            ''' <summary>Sets the line color. Note that there is no getter property, because the 
-            ''' line may have additionally a generated color.</summary>
+            ''' <summary>Gets or sets the line color. With LineColorThematic the lines are drawn in
+            ''' generated colours instead.</summary>
             ''' <value></value>
-            Public WriteOnly Property LineColor() As System.Drawing.Color
+            Public Property LineColor() As System.Drawing.Color
+                Get
+                    Return If(Com Is Nothing, Nothing, ColorTranslator.FromOle(Com.Line.Color))
+                End Get
                 Set(ByVal value As System.Drawing.Color)
                     If Com Is Nothing Then Return
                     ' ToOle keeps only red, green and blue, so alpha is lost. System colours are

@@ -21,7 +21,8 @@ Public NotInheritable Class ExportDialog
             TextBoxWidth.Text = myControl.Width.ToString
             TextBoxHeight.Text = myControl.Height.ToString
             ComboBoxSize.SelectedIndex = 0
-            TextBoxFile.Text = myControl.MapFile.ToLower.Replace(".map", ".bmp")
+            ' A map that was never saved has no MapFile, and so no file name to start from.
+            TextBoxFile.Text = If(myControl.MapFile, "").ToLower.Replace(".map", ".bmp")
         End Set
     End Property
 

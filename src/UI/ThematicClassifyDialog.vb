@@ -41,11 +41,11 @@ Namespace UI
 					ComboMethod.SelectedIndex = 0
 				Else
 					If (.DataRangeOrder = SortOrder.Ascending) Then
-						TextMinimum.Text = .Item(1).Minimum.ToString
-						TextMaximum.Text = .Item(.DataRangeCount - 1).Maximum.ToString
+						TextMinimum.Text = .DataRange(1).Minimum.ToString
+						TextMaximum.Text = .DataRange(.DataRangeCount - 1).Maximum.ToString
 					Else
-						TextMaximum.Text = .Item(1).Maximum.ToString
-						TextMinimum.Text = .Item(.DataRangeCount - 1).Minimum.ToString
+						TextMaximum.Text = .DataRange(1).Maximum.ToString
+						TextMinimum.Text = .DataRange(.DataRangeCount - 1).Minimum.ToString
 					End If
 					ComboMethod.SelectedIndex = 1
 				End If

@@ -96,7 +96,7 @@ Partial Public NotInheritable Class ThematicIsolines
 
         'isolines
         ref.Visible = CheckIsolines.Checked
-        ref.LineStyle = CType(ComboLineStyle.SelectedIndex, MapControl.Map.LineStyles)
+        ref.LineStyle = CType(ComboLineStyle.SelectedIndex, Map.LineStyles)
         ref.LineColor = ColorLine.BackColor
         ' Abs turns a negative entry such as "-3" into 3.
         ref.LineSize = Math.Abs(Integer.Parse(ComboLineSize.Text))
