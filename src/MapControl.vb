@@ -1815,7 +1815,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                         .CheckPathExists = True
                         ' The user's Yes/No choice is applied to every later missing file.
                         ' Cancel asks CancelAll and is asked again next time.
-                        .InitialDirectory = Path.GetFullPath(Filename)
+                        .InitialDirectory = Path.GetDirectoryName(Path.GetFullPath(Filename))
                         .FileName = Path.GetFileName(Filename)
                         If .ShowDialog = DialogResult.OK Then
                             NewFilename = .FileName
@@ -1830,7 +1830,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                     NewFilename = ""
             End Select
             If Not File.Exists(NewFilename) And NewFilename <> "" Then
-                Dim fs As New FileStream(Me.MapFile, FileMode.Open)
+                Dim fs As New FileStream(NewFilename, FileMode.Open)
                 fs.Close()
             End If
         Catch ex As Exception

@@ -8,7 +8,7 @@ Namespace DraberioMap3
         ReadOnly Property Display As CDisplay
     End Interface
 
-    Public Class CMap
+    Partial Public Class CMap
         Implements _CMap
         Public ReadOnly Property Display As New CDisplay Implements _CMap.Display
         Public ReadOnly Property Layers As CLayers
@@ -21,6 +21,8 @@ Namespace DraberioMap3
         Public Property Caption As String = ""
         Public Property WrapDateline As Boolean
         Public Property ZoomExtent As New CExtent
+        ''' <summary>Whether the display bitmap shows the selection inverted.</summary>
+        Private myHighlighted As Boolean
 
         Public Event LayerFileNotFound(ByVal Filename As String, ByRef NewFilename As String, ByRef CancelAll As Boolean)
         ''' <summary>hDC is 0: the display's handle does not fit an Integer on 64-bit systems.</summary>
@@ -62,6 +64,7 @@ Namespace DraberioMap3
                 End Using
             End If
             DrawMap(1, Layers.Count)
+            myHighlighted = False
         End Sub
 
         ''' <summary>Draws layers First to Last (1-based) over what the display holds.</summary>
@@ -81,14 +84,6 @@ Namespace DraberioMap3
             End Using
         End Sub
 
-        Public Function SaveMap(ByVal File As String) As Boolean
-            Return False
-        End Function
-
-        Public Function LoadMap(ByVal File As String) As Boolean
-            Return False
-        End Function
-
         ''' <summary>Adds a layer file with its data file; returns the new layer's 1-based index, 0 on failure.</summary>
         Public Function LoadData(ByVal DataFile As String, ByVal LayerFile As String) As Integer
             Dim l As CVectorLayer = TryCast(Layers.Add(LayerFile), CVectorLayer)
@@ -101,13 +96,14 @@ Namespace DraberioMap3
 
         ''' <summary>Clears the selection and its highlight.</summary>
         Public Sub ClearSelection()
-            If Selections.Count > 0 Then SelectionInvert()
+            If myHighlighted Then SelectionInvert()
             Selections.Clear()
         End Sub
 
         ''' <summary>Inverts the pixels of the selected shapes in the display bitmap, showing or removing the highlight.</summary>
         Public Sub SelectionInvert()
             If Display.Bitmap Is Nothing Then Return
+            myHighlighted = Not myHighlighted
             Using mask As New Bitmap(Display.Bitmap.Width, Display.Bitmap.Height), g As Graphics = Graphics.FromImage(mask)
                 For Each s As CSelection In Selections.myList
                     Dim l As CVectorLayer = TryCast(Layers.List(s.LayerIndex), CVectorLayer)
@@ -152,7 +148,7 @@ Namespace DraberioMap3
         ''' </summary>
         Public Function SelectByPoint(ByVal X As Double, ByVal Y As Double, ByVal GroupByID As Boolean, ByVal Add As Integer, ByRef SelectionIndex As Integer, ByVal Notify As Boolean, ByVal Highlight As Boolean) As CSelection
             Dim hits As List(Of CSelection) = HitTest(X, Y)
-            If Selections.Count > 0 Then SelectionInvert()
+            If myHighlighted Then SelectionInvert()
             If Add = 0 Then Selections.Clear()
             Dim first As CSelection = hits.FirstOrDefault
             If first IsNot Nothing Then
@@ -170,6 +166,7 @@ Namespace DraberioMap3
 
         ''' <summary>Selects every shape at a map point; returns how many are selected.</summary>
         Public Function SelectByPointExt(ByVal X As Double, ByVal Y As Double, ByVal Add As Integer) As Integer
+            If myHighlighted Then SelectionInvert()
             If Add = 0 Then Selections.Clear()
             For Each s As CSelection In HitTest(X, Y)
                 Selections.Add(s)
@@ -179,6 +176,7 @@ Namespace DraberioMap3
 
         ''' <summary>Selects the shapes with an ID on a layer (1-based); returns how many are selected.</summary>
         Public Function SelectByID(ByVal LayerIndex As Integer, ByVal ID As String) As Integer
+            If myHighlighted Then SelectionInvert()
             Selections.Clear()
             Dim l As CVectorLayer = TryCast(Layers.List(LayerIndex - 1), CVectorLayer)
             If l IsNot Nothing Then

@@ -24,6 +24,8 @@ Namespace DraberioMap3
         Public ReadOnly Property Properties As New CDataProperties
         Public Property Visible As Boolean
         Public Property DataType As mplDataType
+        ''' <summary>The file the data was read from, kept in map files.</summary>
+        Friend DataFile As String
 
         Friend Sub New(ByVal l As CVectorLayer)
             myLayer = l
@@ -164,6 +166,7 @@ Namespace DraberioMap3
         ''' <summary>Reads a .dbf or a text table; the data stays not Valid when the file cannot be read.</summary>
         Public Sub OpenDataByFile(ByVal File As String, ByVal Options As Object)
             ClearDataClassified()
+            DataFile = File
             Try
                 If IO.Path.GetExtension(File).ToLower = ".dbf" Then ReadDbf(File) Else ReadTable(File)
             Catch ex As Exception

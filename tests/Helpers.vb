@@ -16,7 +16,7 @@ Public Module Helpers
                                            If onOpen IsNot Nothing Then onOpen(f)
                                            ' Mono validates disabled boxes too on closing, which some dialogs refuse while empty.
                                            AddHandler f.FormClosing, Sub(s2, e2) e2.Cancel = False
-                                           f.Close()
+                                           If f.DialogResult = DialogResult.None Then f.Close()
                                        End If
                                    Next
                                End Sub
@@ -64,6 +64,46 @@ Public Module Helpers
 
     Public Function Points() As String
         Return MakeShapefile("points", Pt(10, 10), Pt(90, 40), Pt(60, 25))
+    End Function
+
+    ''' <summary>Clicks the button of a form (or its children) whose text is this, as a user would.</summary>
+    Public Sub ClickButton(ByVal parent As Control, ByVal text As String)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
+                CType(c, Button).PerformClick()
+                Return
+            End If
+            ClickButton(c, text)
+        Next
+    End Sub
+
+    ''' <summary>Lets the message loop run (timers included) for a while.</summary>
+    Public Sub Pump(ByVal milliseconds As Integer)
+        Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop While Date.Now < until
+    End Sub
+
+    ''' <summary>Raises a mouse event (Down, Move, Up) on the map's canvas, as a user's left button would.</summary>
+    Public Sub Mouse(ByVal map As MapControl, ByVal kind As String, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod("OnMouse" & kind, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map.MapCanvas, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>A click: the button goes down and up at one place.</summary>
+    Public Sub Click(ByVal map As MapControl, ByVal p As Point)
+        Mouse(map, "Down", p.X, p.Y)
+        Mouse(map, "Up", p.X, p.Y)
+    End Sub
+
+    ''' <summary>Calls a protected member of the control, as the framework does for input.</summary>
+    Public Function CallProtected(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return target.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Public Function Center(ByVal e As Extent) As PointD
+        Return New PointD((e.XMin + e.XMax) / 2, (e.YMin + e.YMax) / 2)
     End Function
 
     ''' <summary>The canvas bitmap of the control.</summary>

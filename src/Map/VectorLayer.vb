@@ -107,6 +107,23 @@ Public NotInheritable Class VectorLayer : Implements IDisposable
         Return Me(myEnum)
       End Get
     End Property
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Feature
+      '<summary>The feature at a zero-based index, read from the engine layer's vectors.</summary>
+      Get
+        Dim f As New Feature
+        With myParent.myLayer.Vectors.Item(Index + 1)
+          f.Type = CType(.VectorType, FeatureTypes)
+          f.ID = .ID : f.Name = .Name
+          f.Extent = New Extent(.FullExtent.xMin, .FullExtent.yMin, .FullExtent.xMax, .FullExtent.yMax)
+          f.Parts = .Parts
+          ReDim f.Points(.X.Length - 1)
+          For i As Integer = 0 To .X.Length - 1
+            f.Points(i) = New PointD(.X(i), .Y(i))
+          Next
+        End With
+        Return f
+      End Get
+    End Property
   End Class
 
   Public Structure Feature
