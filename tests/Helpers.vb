@@ -91,8 +91,25 @@ Public Module Helpers
         GetType(Control).GetMethod("OnMouse" & kind, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map.MapCanvas, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
+    ''' <summary>
+    ''' Drags with the X server's real pointer (xdotool) from a client point of the map by dx
+    ''' pixels in small steps, so that the drag and drop runs as a user's would. A last click ends
+    ''' a drag whose release came before the drag had started.
+    ''' </summary>
+    Public Sub DragWithMouse(ByVal map As MapControl, ByVal from As System.Drawing.Point, ByVal dx As Integer)
+        map.FindForm.Location = New System.Drawing.Point(0, 0)
+        Pump(200)
+        Dim s As System.Drawing.Point = map.PointToScreen(from)
+        Dim steps As String = String.Join("; ", Enumerable.Range(1, 10).Select(Function(i) String.Format("xdotool mousemove {0} {1}; sleep 0.1", s.X + dx * i \ 10, s.Y)))
+        Dim p As Process = Process.Start("bash", String.Format("-c ""xdotool mousemove {0} {1}; sleep 0.2; xdotool mousedown 1; sleep 0.2; {2}; sleep 0.2; xdotool mouseup 1; sleep 1; xdotool click 1""", s.X, s.Y, steps))
+        Do Until p.HasExited
+            Pump(20)
+        Loop
+        Pump(200)
+    End Sub
+
     ''' <summary>A click: the button goes down and up at one place.</summary>
-    Public Sub Click(ByVal map As MapControl, ByVal p As Point)
+    Public Sub Click(ByVal map As MapControl, ByVal p As System.Drawing.Point)
         Mouse(map, "Down", p.X, p.Y)
         Mouse(map, "Up", p.X, p.Y)
     End Sub
