@@ -1793,6 +1793,17 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
     End Sub
 
 #Region " Printing "
+    Private Sub myPrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles myPrintDoc.PrintPage
+        ' The map is scaled into the print area, keeping its aspect. An empty area means the
+        ' page's margin bounds.
+        Dim area As Rectangle = If(myPrintArea.IsEmpty, e.MarginBounds, myPrintArea)
+        Dim bmp As Bitmap = myDisplay.Bitmap
+        If bmp IsNot Nothing Then
+            Dim f As Double = Math.Min(area.Width / bmp.Width, area.Height / bmp.Height)
+            e.Graphics.DrawImage(bmp, area.X, area.Y, CInt(bmp.Width * f), CInt(bmp.Height * f))
+        End If
+    End Sub
+
     Private Sub myPrintDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles myPrintDoc.EndPrint
     End Sub
 

@@ -92,14 +92,14 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Drags with the X server's real pointer (xdotool) from a client point of the map by dx
+    ''' Drags with the X server's real pointer (xdotool) from a client point of a control by dx
     ''' pixels in small steps, so that the drag and drop runs as a user's would. A last click ends
     ''' a drag whose release came before the drag had started.
     ''' </summary>
-    Public Sub DragWithMouse(ByVal map As MapControl, ByVal from As System.Drawing.Point, ByVal dx As Integer)
-        map.FindForm.Location = New System.Drawing.Point(0, 0)
+    Public Sub DragWithMouse(ByVal target As Control, ByVal from As System.Drawing.Point, ByVal dx As Integer)
+        target.FindForm.Location = New System.Drawing.Point(0, 0)
         Pump(200)
-        Dim s As System.Drawing.Point = map.PointToScreen(from)
+        Dim s As System.Drawing.Point = target.PointToScreen(from)
         Dim steps As String = String.Join("; ", Enumerable.Range(1, 10).Select(Function(i) String.Format("xdotool mousemove {0} {1}; sleep 0.1", s.X + dx * i \ 10, s.Y)))
         Dim p As Process = Process.Start("bash", String.Format("-c ""xdotool mousemove {0} {1}; sleep 0.2; xdotool mousedown 1; sleep 0.2; {2}; sleep 0.2; xdotool mouseup 1; sleep 1; xdotool click 1""", s.X, s.Y, steps))
         Do Until p.HasExited
@@ -121,6 +121,21 @@ Public Module Helpers
 
     Public Function Center(ByVal e As Extent) As PointD
         Return New PointD((e.XMin + e.XMax) / 2, (e.YMin + e.YMax) / 2)
+    End Function
+
+    ''' <summary>A control of a form or panel by its name.</summary>
+    Public Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>Whether a bitmap holds a pixel of this colour.</summary>
+    Public Function HasColor(ByVal img As Bitmap, ByVal c As Color) As Boolean
+        For y As Integer = 0 To img.Height - 1
+            For x As Integer = 0 To img.Width - 1
+                If img.GetPixel(x, y).ToArgb = c.ToArgb Then Return True
+            Next
+        Next
+        Return False
     End Function
 
     ''' <summary>The canvas bitmap of the control.</summary>

@@ -17,7 +17,8 @@ Public NotInheritable Class Legend
 
     Private myControl As MapControl
     Private myDragPoint As Point
-    Private myText As String
+    ''' <summary>Starts empty: a window is made with the control's Text, which may not be Nothing under Mono.</summary>
+    Private myText As String = ""
 
     '-----------------------------------------------------------------------------
     ' Constructor  -

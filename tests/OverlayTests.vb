@@ -1,0 +1,81 @@
+Imports Draberio.MapControl.UI
+
+''' <summary>Issue jobs: legend, scale bar and titles, and the map options dialog that sets them.</summary>
+Public Class OverlayTests
+
+    Private Function TwoLayerMap() As MapControl
+        Dim map As MapControl = NewMap(400, 300)
+        map.MapLayers.Add(Polygons())
+        map.MapLayers.Add(Points())
+        Return map
+    End Function
+
+    <Fact>
+    Public Sub LegendShowsALayerRowEachAndItsImages()
+        Dim map As MapControl = TwoLayerMap()
+        Dim fill As Color = map.MapLayers(0).FillColor
+        map.MapLegend.Text = "Legend"
+        map.MapLegend.Enabled = True
+        Assert.True(map.Redraw())
+        Dim shown As Bitmap = CType(map.MapLegend.Image, Bitmap)
+        Assert.True(map.MapLegend.Visible)
+        Assert.True(HasColor(shown, fill))
+        Assert.True(HasColor(shown, map.MapLayers(1).FillColor))
+
+        ' The legend image leaves the caption out: one row less.
+        Dim img As Bitmap = map.MapLegendImage
+        Assert.True(HasColor(img, fill))
+        Assert.True(img.Height < shown.Height)
+        Assert.Equal(shown.Width + 1, img.Width)
+        map.MapLayers(1).LegendVisible = False
+        Assert.True(map.MapLegendImage.Height < img.Height)
+
+        Dim swatch As Bitmap = CType(map.MapLayers(0).LegendImage(New Size(30, 20), New Point(5, 5), New Size(20, 10), Color.White), Bitmap)
+        Assert.Equal(fill.ToArgb, swatch.GetPixel(15, 10).ToArgb)
+        Assert.Equal(Color.White.ToArgb, swatch.GetPixel(1, 1).ToArgb)
+    End Sub
+
+    <Fact>
+    Public Sub ScaleBarAndTitlesShowAndStayInside()
+        Dim map As MapControl = TwoLayerMap()
+        map.MapScaleBar.Enabled = True
+        map.MapTitle.Text = "Title"
+        map.MapTitle.Enabled = True
+        map.Redraw()
+        Assert.True(map.MapScaleBar.Visible)
+        Assert.True(map.MapTitle.Visible)
+        Assert.True(HasColor(CType(map.MapScaleBar.Image, Bitmap), Color.Black))
+
+        map.MapTitle.Location = New Point(380, 290)
+        map.FindForm.ClientSize = New Size(300, 200)
+        Application.DoEvents()
+        Assert.True(map.MapTitle.Right <= 300 AndAlso map.MapTitle.Bottom <= 200)
+
+        ' A user drags the legend to a new place.
+        map.MapLegend.Enabled = True
+        map.Redraw()
+        Dim left As Integer = map.MapLegend.Left
+        DragWithMouse(map.MapLegend, New Point(5, 5), 60)
+        Assert.True(map.MapLegend.Left > left + 20)
+    End Sub
+
+    <Fact>
+    Public Sub MapOptionsDialogSetsTitlesLegendAndMapColour()
+        Dim map As MapControl = TwoLayerMap()
+        Dim d As New MapOptionsDialog With {.MapControl = map}
+        Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                              Dim list As ListView = Find(Of ListView)(f, "ListAnno")
+                                              list.Items(0).Checked = True
+                                              list.Items(2).Checked = True
+                                              Find(Of TextBox)(f, "TextTitle").Text = "My map"
+                                              Find(Of Control)(f, "ColorMap").BackColor = Color.Yellow
+                                              ClickButton(f, "OK")
+                                          End Sub)
+        Assert.Equal("My map", map.MapTitle.Text)
+        Assert.True(map.MapTitle.Enabled)
+        Assert.True(map.MapLegend.Enabled)
+        Assert.False(map.MapScaleBar.Enabled)
+        map.Redraw()
+        Assert.Equal(Color.Yellow.ToArgb, CanvasImage(map).GetPixel(1, 1).ToArgb)
+    End Sub
+End Class
