@@ -176,6 +176,7 @@ Namespace DraberioMap3
             Try
                 Select Case IO.Path.GetExtension(File).ToLower
                     Case ".shp" : l = CVectorLayer.FromShapefile(File)
+                    Case ".mpl" : l = CVectorLayer.FromMpl(File)
                 End Select
             Catch ex As Exception
                 l = Nothing

@@ -64,7 +64,7 @@ Namespace DraberioMap3
         End Property
     End Class
 
-    Public Class CVectorLayer
+    Partial Public Class CVectorLayer
         Inherits CLayerBase
         Implements ILabel, IDataSet
         Public ReadOnly Property Vectors As New CVectors

@@ -8,21 +8,31 @@ Public Module Helpers
     ''' <summary>Runs action while a timer closes each modal form that opens (first calling onOpen with it), and returns those forms' titles.</summary>
     Public Function Dismissing(ByVal action As Action, Optional ByVal onOpen As Action(Of Form) = Nothing) As List(Of String)
         Dim titles As New List(Of String)
+        Dim failure As Exception = Nothing
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
                                        If f.Modal AndAlso Not titles.Contains(f.Text & "#" & f.GetHashCode) Then
                                            titles.Add(f.Text & "#" & f.GetHashCode)
-                                           If onOpen IsNot Nothing Then onOpen(f)
                                            ' Mono validates disabled boxes too on closing, which some dialogs refuse while empty.
                                            AddHandler f.FormClosing, Sub(s2, e2) e2.Cancel = False
-                                           If f.DialogResult = DialogResult.None Then f.Close()
+                                           ' Run from the form's queue, so that the timer ticks again in the dialogs it opens.
+                                           Dim form As Form = f
+                                           form.BeginInvoke(New Action(Sub()
+                                                                           Try
+                                                                               If onOpen IsNot Nothing Then onOpen(form)
+                                                                           Catch ex As Exception
+                                                                               If failure Is Nothing Then failure = ex
+                                                                           End Try
+                                                                           If form.DialogResult = DialogResult.None Then form.Close()
+                                                                       End Sub))
                                        End If
                                    Next
                                End Sub
             t.Start()
             action()
         End Using
+        If failure IsNot Nothing Then Throw New Exception("In a dialog: " & failure.Message, failure)
         Return titles.Select(Function(s) s.Substring(0, s.LastIndexOf("#"c))).ToList
     End Function
 

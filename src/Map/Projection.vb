@@ -11,6 +11,14 @@ Public NotInheritable Class Projection
 
     Private Com As CProjection
 
+    ''' <summary>
+    ''' Projiziert von einer Eingabe- in eine Ausgabeprojektion, as ProjectionDialog gives them
+    ''' (e.g. "proj=utm datum=WGS84 ellps=WGS84 zone=32").
+    ''' </summary>
+    Public Sub New(ByVal InputProjection As String, ByVal OutputProjection As String)
+        Com = New CProjection(InputProjection, OutputProjection)
+    End Sub
+
     Public Sub Dispose() Implements System.IDisposable.Dispose
         Com = Nothing
     End Sub

@@ -10,6 +10,9 @@ Public Class ImportDialog
     ''' </summary>
     Private WithEvents Com As CImport = New CImportClass()
     Private myCancel As Boolean = False
+    ''' <summary>The input and output projections chosen with the "Settings..." buttons.</summary>
+    Private myInProj As String
+    Private myOutProj As String
     Public OutputPath As String
     Public OutputFile As String
 
@@ -91,18 +94,67 @@ Public Class ImportDialog
     End Sub
 
     Private Sub RadioSetRange_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioSetRange.CheckedChanged
-        TextXmin.Enabled = False
+        TextXmin.Enabled = RadioSetRange.Checked
         TextXmin.Text = ""
         TextXmin.BackColor = ComboUnits.BackColor
-        TextYmin.Enabled = False
+        TextYmin.Enabled = RadioSetRange.Checked
         TextYmin.Text = ""
         TextYmin.BackColor = ComboUnits.BackColor
-        TextXmax.Enabled = False
+        TextXmax.Enabled = RadioSetRange.Checked
         TextXmax.Text = ""
         TextXmax.BackColor = ComboUnits.BackColor
-        TextYmax.Enabled = False
+        TextYmax.Enabled = RadioSetRange.Checked
         TextYmax.Text = ""
         TextYmax.BackColor = ComboUnits.BackColor
+    End Sub
+
+    ''' <summary>
+    ''' Converts the file with the chosen options into OutputPath (else the file's own folder),
+    ''' named as the file with ".mpl", and closes with OK; an abort or cancel closes with Cancel.
+    ''' </summary>
+    Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
+        Dim range As CExtent = Nothing
+        If RadioSetRange.Checked Then
+            Dim x1, y1, x2, y2 As Double
+            If Not (Double.TryParse(TextXmin.Text, x1) And Double.TryParse(TextYmin.Text, y1) And Double.TryParse(TextXmax.Text, x2) And Double.TryParse(TextYmax.Text, y2)) OrElse x1 >= x2 OrElse y1 >= y2 Then
+                MessageBox.Show("Please enter a valid coordinate range.", "Import")
+                Exit Sub
+            End If
+            range = New CExtent With {.xMin = x1, .yMin = y1, .xMax = x2, .yMax = y2}
+        End If
+        ' Load removed the status tab; ImportStatus shows the progress on it.
+        If Not Me.TabControl.TabPages.Contains(TabStatus) Then Me.TabControl.TabPages.Add(TabStatus)
+        Me.TabControl.SelectedTab = TabStatus
+        Dim folder As String = If(OutputPath, System.IO.Path.GetDirectoryName(Com.Filename))
+        Dim file As String = System.IO.Path.Combine(folder, System.IO.Path.GetFileNameWithoutExtension(Com.Filename) & ".mpl")
+        Dim idField As String = If(ComboID.SelectedIndex > 0, ComboID.Text, Nothing)
+        Dim nameField As String = If(ComboName.SelectedIndex > 0, ComboName.Text, Nothing)
+        Dim unitMeter As Double = Val(ComboUnits.Text)
+        If Com.Convert(file, idField, nameField, CheckSkipNull.Checked, CheckPoints.Checked, CheckLines.Checked, CheckPolys.Checked, Radio32.Checked, _
+                       If(CheckProjection.Checked, myInProj, Nothing), If(CheckProjection.Checked, myOutProj, Nothing), range, unitMeter) Then
+            OutputFile = file
+            Me.DialogResult = DialogResult.OK
+        Else
+            Me.DialogResult = DialogResult.Cancel
+        End If
+    End Sub
+
+    Private Sub ButtonInProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonInProj.Click
+        Dim d As New ProjectionDialog With {.Projection = myInProj}
+        If d.ShowDialog(Me) = DialogResult.OK Then
+            myInProj = d.Projection
+            LabelInProj.Text = "Projection: " & myInProj
+        End If
+        d.Dispose()
+    End Sub
+
+    Private Sub ButtonOutProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOutProj.Click
+        Dim d As New ProjectionDialog With {.Projection = myOutProj}
+        If d.ShowDialog(Me) = DialogResult.OK Then
+            myOutProj = d.Projection
+            LabelOutProj.Text = "Projection: " & myOutProj
+        End If
+        d.Dispose()
     End Sub
 
     ''' <summary>

@@ -70,19 +70,19 @@ Public Class ProjectionDialog
             ' GetParameters and SaveParameters look codes up by combo index, so both must stay
             ' aligned. A Datum without a datum attribute throws out of Load.
             ComboDatum.Items.Add(n.InnerText)
-            ArrayDatums.Add(n.Attributes.Item("datum").InnerText)
+            ArrayDatums.Add(n.Attributes("datum").InnerText)
         Next
 
         'load list of spheroids
         For Each n In XmlDoc.SelectNodes("//Spheroids/Spheroid")
             ComboSpheroid.Items.Add(n.InnerText)
-            ArraySpheroids.Add(n.Attributes.Item("ellps").InnerText)
+            ArraySpheroids.Add(n.Attributes("ellps").InnerText)
         Next
 
         'load list of projections
         For Each n In XmlDoc.SelectNodes("//Projections/Projection")
             ComboProjection.Items.Add(n.InnerText)
-            ArrayProjections.Add(n.Attributes.Item("proj").InnerText)
+            ArrayProjections.Add(n.Attributes("proj").InnerText)
         Next
 
         'load list of coordinate systems
@@ -101,7 +101,7 @@ Public Class ProjectionDialog
         'get defaults
         nd = XmlDoc.SelectSingleNode("//Defaults")
         If (nd IsNot Nothing) Then
-            myDefault = nd.Attributes.Item("default").Value
+            myDefault = nd.Attributes("default").Value
             For Each n2 In nd.ChildNodes
                 For Each att As XmlAttribute In n2.Attributes
                     ' Hashtable.Add throws on a duplicate key, so an attribute name may occur only
@@ -382,7 +382,9 @@ Public Class ProjectionDialog
             'get parameters, build string
             For i = 1 To 7
                 With txtParameter(i)
-                    If (Not .Visible) Then Exit For
+                    ' The boxes in use carry their parameter name in Tag; Visible is False for
+                    ' all of them while the list of coordinate systems is the page shown.
+                    If (.Tag Is Nothing) Then Exit For
                     If (Not (.Tag Is Nothing)) Then
                         ' Example result: "proj=utm datum=WGS84 ellps=WGS84 zone=32".
                         s += " " & .Tag.ToString & "=" & .Text.Trim
