@@ -226,7 +226,10 @@ Namespace DraberioMap3
                     Dim p() As String = head(c).Split("@"c)
                     Dim v As Double
                     If Double.TryParse(cells(c).Trim, NumberStyles.Float, CultureInfo.InvariantCulture, v) Then
-                        values(params.IndexOf(p(0)))(If(p.Length > 1, times.IndexOf(p(1)), 0))(r) = v
+                        ' A column without a time step holds the parameter at every step.
+                        For Each t As Integer In If(p.Length > 1, {times.IndexOf(p(1))}, Enumerable.Range(0, values(0).Length))
+                            values(params.IndexOf(p(0)))(t)(r) = v
+                        Next
                     End If
                 Next
             Next

@@ -105,7 +105,7 @@ Namespace Map
             End Get
             Set(ByVal value As Integer)
                 If Com Is Nothing Then Return
-                If Com.CurParameter <> value + 1 Then Com.CurParameter = value
+                If Com.CurParameter <> value Then Com.CurParameter = value
                 If TypeOf Com Is DraberioMap3.CVectorData Then
                     With DirectCast(Com, DraberioMap3.CVectorData)
                         .CurParameter = Com.CurParameter

@@ -540,6 +540,12 @@ LayerIsGrid:
             End With
         End Sub
 
+        ' Divide min to max into a count of equal classes
+        Public Sub Classify(ByVal Min As Double, ByVal Max As Double, ByVal Count As Integer)
+            If Count < 1 Then Exit Sub
+            Classify(Min, Max, (Max - Min) / Count)
+        End Sub
+
         ''# Color ramp
         ' Creates a color ramp between 2 ant 3 colors
         Public Sub ColorRamp()
@@ -599,9 +605,9 @@ LayerIsGrid:
         Public Function LoadLegend(LegendFile As String) As Boolean
             If Not Com Is Nothing Then
                 With Me.myLayer.Thematic.Data
-                    ' Loads the legend stored for the active parameter. Parameter is the index
-                    ' into Parameters.
-                    LoadLegend = Com.RetrieveFrom(LegendFile, .Parameters(.Parameter))
+                    ' Loads the legend stored for the active parameter. Parameter is 1-based and
+                    ' Parameters 0-based.
+                    LoadLegend = Com.RetrieveFrom(LegendFile, .Parameters(.Parameter - 1))
                 End With
             Else
                 LoadLegend = False
@@ -633,7 +639,8 @@ LayerIsGrid:
                     If LegendFile.Length = 0 Then
                         SaveLegend = Com.Save()
                     Else
-                        SaveLegend = Com.SaveTo(LegendFile, .Parameters(.Parameter))
+                        ' Parameter is 1-based and Parameters 0-based.
+                        SaveLegend = Com.SaveTo(LegendFile, .Parameters(.Parameter - 1))
                     End If
                 End With
             Else

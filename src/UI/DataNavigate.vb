@@ -90,7 +90,7 @@ Public Class DataNavigate
             If (Me.DesignMode) Then Return
             If myData Is Nothing Then Return
             myData.Parameter = Math.Max(1, Math.Min(Value, myData.ParameterCount))
-            If Value < myCombo.Items.Count Then myCombo.SelectedItem = Value
+            If myData.Parameter <= myCombo.Items.Count Then myCombo.SelectedIndex = myData.Parameter - 1
             ' Parameters is zero-based while Parameter is 1-based, hence the -1.
             myParameter = myData.Parameters(myData.Parameter - 1)
             SetText()
@@ -355,7 +355,7 @@ Public Class DataNavigate
                 myControl.DrawLayers(myLayer)
                 RaiseEvent Navigate(Me, New ObjEventArgs(Text))
             ElseIf myloop = True Then
-                myData.TimeStep = 0
+                myData.TimeStep = 1
                 SetText()
                 myControl.DrawLayers(myLayer)
                 RaiseEvent Navigate(Me, New ObjEventArgs(Text))

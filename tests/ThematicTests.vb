@@ -1,0 +1,185 @@
+Imports Draberio.MapControl.UI
+
+''' <summary>Issue jobs: thematic data on vector layers, its classification and colours, legend files, and the panels.</summary>
+Public Class ThematicTests
+
+    ''' <summary>Two squares whose .dbf gives VALUE 10 and 20, added with their data.</summary>
+    Private Function DataMap(ByRef layer As Layer) As MapControl
+        Dim map As MapControl = NewMap(400, 300)
+        Dim shp As String = Polygons()
+        layer = map.MapLayers.Add(shp, Path.ChangeExtension(shp, ".dbf"), "data")
+        Return map
+    End Function
+
+    Private Shared Function ColorAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
+        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
+        Return CanvasImage(map).GetPixel(p.X, p.Y)
+    End Function
+
+    <Fact>
+    Public Sub DataFileColoursTheFeaturesByClass()
+        Dim l As Layer = Nothing
+        Dim map As MapControl = DataMap(l)
+        With l.Thematic
+            Assert.True(.Valid)
+            Assert.Equal({"VALUE"}, .Data.Parameters)
+            Assert.Equal(10, .Data.Minimum)
+            Assert.Equal(20, .Data.Maximum)
+            .Classify(0, 30, 2)
+            .ColorRamp(Color.Red, Color.Blue)
+        End With
+        map.Redraw()
+        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 25, 25).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 75, 25).ToArgb)
+
+        ' A transparent no-data range leaves the feature out.
+        l.Thematic.NoData = New ThematicData.NoDataRange With {.Enabled = True, .Min = 15, .Max = 25, .Transparent = True}
+        map.Redraw()
+        Assert.Equal(Color.White.ToArgb, ColorAt(map, 75, 25).ToArgb)
+
+        ' Values set directly, by ID.
+        Assert.True(l.Thematic.SetData({"2", "1"}, {5.0, 50.0}))
+        Assert.Equal(50, l.Thematic.Data.Maximum)
+        Assert.Equal({"2", "1"}, l.Thematic.Data.Index)
+    End Sub
+
+    <Fact>
+    Public Sub TextTablesGiveParametersAndTimeSteps()
+        Dim l As Layer = Nothing
+        Dim map As MapControl = DataMap(l)
+        Dim table As String = Path.Combine(TempDir, "table.txt")
+        File.WriteAllLines(table, {"ID;Rain@2020;Rain@2021;Temp", "1;1;3;7", "2;2;4;8"})
+        Assert.True(l.Thematic.OpenData(table))
+        With l.Thematic.Data
+            Assert.Equal({"Rain", "Temp"}, .Parameters)
+            Assert.Equal({"2020", "2021"}, .TimeSteps)
+            Assert.Equal(1, .TimeStep)
+            Assert.Equal(2, .Maximum)
+            .TimeStep = 2
+            Assert.Equal(4, .Maximum)
+            .Parameter = 2
+            Assert.Equal(8, .Maximum)
+            ' Back to the parameter just below the current one.
+            .Parameter = 1
+            Assert.Equal(1, .Parameter)
+        End With
+
+        File.WriteAllText(Path.Combine(TempDir, "empty.txt"), "ID" & vbLf & "1" & vbLf)
+        Assert.False(l.Thematic.OpenData(Path.Combine(TempDir, "empty.txt")))
+        Assert.False(l.Thematic.Valid)
+    End Sub
+
+    <Fact>
+    Public Sub ClassesRampsAndLegendFiles()
+        Dim l As Layer = Nothing
+        Dim map As MapControl = DataMap(l)
+        Dim table As String = Path.Combine(TempDir, "two.txt")
+        File.WriteAllLines(table, {"ID,A,B", "1,0,100", "2,10,200"})
+        l.Thematic.OpenData(table)
+        With l.Thematic
+            .Classify(0, 100, 4)
+            Assert.Equal(4, .DataRangeCount)
+            Assert.Equal(25, .DataRange(1).Maximum)
+            Assert.Equal({Double.NegativeInfinity, 25, 50, 75}, .DataRanges.Select(Function(r) r.Minimum))
+            .Classify(0, 100, 50.0)
+            Assert.Equal(2, .DataRangeCount)
+            .Classify(0, 90, 3)
+            .ColorRamp(Color.Red, Color.Lime, Color.Blue)
+            Assert.Equal({Color.Red.ToArgb, Color.Lime.ToArgb, Color.Blue.ToArgb}, .DataRanges.Select(Function(r) r.Color.ToArgb))
+            .FormatString = "0"
+            .FormatLabels()
+            Assert.Equal("30 - 60", .DataRanges(1).Label)
+
+            ' The legend of the second, current parameter is saved under its name and read back.
+            .Data.Parameter = 2
+            Dim legend As String = Path.Combine(TempDir, "ranges.leg")
+            Assert.True(.SaveLegend(legend))
+            Assert.Contains("[B]", File.ReadAllLines(legend))
+            .ColorRamp(Color.Black, Color.White)
+            Assert.True(.LoadLegend(legend))
+            Assert.Equal(Color.Red.ToArgb, .DataRanges(0).Color.ToArgb)
+            Assert.True(.UseLegendFiles = False)
+            Assert.Equal(legend, .LegendFile)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub ClassifyDialogClassifiesAndPropertiesPanelCommits()
+        Dim l As Layer = Nothing
+        Dim map As MapControl = DataMap(l)
+        Dim d As New ThematicClassifyDialog With {.MapLayer = l}
+        Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                              Find(Of ComboBox)(f, "ComboMethod").SelectedIndex = 0
+                                              Find(Of TextBox)(f, "TextMinimum").Text = "0"
+                                              Find(Of TextBox)(f, "TextMaximum").Text = "40"
+                                              Find(Of ComboBox)(f, "ComboCount").Text = "4"
+                                              Find(Of Control)(f, "ColorMin").BackColor = Color.Red
+                                              Find(Of Control)(f, "ColorMax").BackColor = Color.Blue
+                                              ClickButton(f, "OK")
+                                          End Sub)
+        Assert.Equal(4, l.Thematic.DataRangeCount)
+        Assert.Equal(10, l.Thematic.DataRange(1).Maximum)
+        Assert.Equal(Color.Blue.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
+
+        ' Cancel puts the classes back.
+        d = New ThematicClassifyDialog With {.MapLayer = l}
+        Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                              Find(Of ComboBox)(f, "ComboCount").Text = "2"
+                                              ClickButton(f, "Cancel")
+                                          End Sub)
+        Assert.Equal(4, l.Thematic.DataRangeCount)
+
+        Dim panel As New ThematicProperties With {.MapLayer = l}
+        Dim host As New Form
+        host.Controls.Add(panel)
+        host.Show()
+        Find(Of Button)(panel, "ButtonRevertColors").PerformClick()
+        panel.Commit()
+        Assert.Equal(Color.Red.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
+        map.Redraw()
+        Assert.Equal(l.Thematic.DataRanges(2).Color.ToArgb, ColorAt(map, 75, 25).ToArgb)
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DataNavigateStepsThroughTimeAndParameters()
+        Dim l As Layer = Nothing
+        Dim map As MapControl = DataMap(l)
+        Dim table As String = Path.Combine(TempDir, "steps.txt")
+        File.WriteAllLines(table, {"ID" & vbTab & "P@1" & vbTab & "P@2" & vbTab & "P@3" & vbTab & "Q@1", "1" & vbTab & "1" & vbTab & "2" & vbTab & "3" & vbTab & "9", "2" & vbTab & "1" & vbTab & "2" & vbTab & "3" & vbTab & "9"})
+        l.Thematic.OpenData(table)
+        Dim nav As New DataNavigate
+        Dim host As New Form
+        host.Controls.Add(nav)
+        host.Show()
+        nav.MapControl = map
+        Dim said As New List(Of String)
+        AddHandler nav.Navigate, Sub(s, e) said.Add(CStr(e.Obj))
+        Dim data As ThematicData = l.Thematic.Data
+
+        nav.NextStep()
+        Assert.Equal(2, data.TimeStep)
+        Assert.Equal("P - Time step 2", said.Last)
+        nav.LastStep()
+        Assert.Equal(3, data.TimeStep)
+        nav.FirstStep()
+        Assert.Equal(1, data.TimeStep)
+        nav.PreviousStep()
+        Assert.Equal(1, data.TimeStep)
+        nav.Timestep = 9
+        Assert.Equal(3, nav.Timestep)
+
+        ' Playing forward in a loop wraps from the last step to the first.
+        nav.PlayLoop = True
+        nav.Interval = 50
+        nav.ForwardPlay()
+        Pump(80)
+        nav.StopPlay()
+        Assert.Equal(1, data.TimeStep)
+
+        nav.Parameter = 5
+        Assert.Equal(2, nav.Parameter)
+        Assert.Equal("Q - Time step 1", nav.Text)
+        host.Close()
+    End Sub
+End Class
