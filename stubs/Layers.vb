@@ -177,6 +177,8 @@ Namespace DraberioMap3
                 Select Case IO.Path.GetExtension(File).ToLower
                     Case ".shp" : l = CVectorLayer.FromShapefile(File)
                     Case ".mpl" : l = CVectorLayer.FromMpl(File)
+                    Case ".asc" : l = DraberioGrid3.CD2Grid.FromAscii(File)
+                    Case ".bmp", ".png", ".jpg", ".jpeg", ".gif", ".tif", ".tiff" : l = CImageLayer.FromPicture(File)
                 End Select
             Catch ex As Exception
                 l = Nothing

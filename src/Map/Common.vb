@@ -59,8 +59,11 @@ Friend Module Utility
             If .StrikeThru Then style = style Or FontStyle.Strikeout
 
             ' The absolute value is used, so a negative map font size gives the same font as its
-            ' positive value.
-            Return New Font(.Name, CSng(Math.Abs(.Size)), style, unit)
+            ' positive value. Map font sizes are points; pixel units take them at 96 pixels per
+            ' inch, the reverse of SetFont, so 12 pt becomes 16 px.
+            Dim size As Double = Math.Abs(.Size)
+            If unit = GraphicsUnit.Pixel Or unit = GraphicsUnit.Display Then size = size * 96.0F / 72.0F
+            Return New Font(.Name, CSng(size), style, unit)
 
         End With
     End Function

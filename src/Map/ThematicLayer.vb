@@ -462,14 +462,14 @@ LayerIsGrid:
             Get
                 If myLayer Is Nothing Then Return False
                 If myLayer.LayerType <> LayerTypes.Grid Then Return False
-                ' Smoothing is read from the layer object, not from Com. Non-grid layers give
+                ' Smoothing is read from the grid's Z data, not from Com. Non-grid layers give
                 ' False.
-                Return CType(myLayer.Com, DraberioGrid3.CZData).Smoothing
+                Return CType(myLayer.Com, DraberioGrid3.CD2Grid).ZData.Smoothing
             End Get
             Set(ByVal Value As Boolean)
                 If myLayer Is Nothing Then Exit Property
                 If myLayer.LayerType <> LayerTypes.Grid Then Exit Property
-                CType(myLayer.Com, DraberioGrid3.CZData).Smoothing = Value
+                CType(myLayer.Com, DraberioGrid3.CD2Grid).ZData.Smoothing = Value
             End Set
         End Property
 

@@ -54,6 +54,7 @@ Partial Public NotInheritable Class ThematicIsolines
         ColorLine.BackColor = ref.LineColor
         ComboLineSize.Text = ref.LineSize.ToString
         CheckRangeColor.Checked = ref.LineColorThematic
+        CheckIsoLabels.Checked = ref.LabelsVisible
 
         'label
         fo = ref.LabelFont
@@ -99,11 +100,12 @@ Partial Public NotInheritable Class ThematicIsolines
         ref.LineStyle = CType(ComboLineStyle.SelectedIndex, Map.LineStyles)
         ref.LineColor = ColorLine.BackColor
         ' Abs turns a negative entry such as "-3" into 3.
-        ref.LineSize = Math.Abs(Integer.Parse(ComboLineSize.Text))
+        ref.LineSize = Math.Abs(Integer.Parse(ComboLineSize.Text.Replace("px", "").Trim))
 
         'labels
         ref.LabelsVisible = CheckIsoLabels.Checked
         ref.LineColorThematic = CheckRangeColor.Checked
+        ref.LabelColor = ColorFont.BackColor
 
         If CheckBold.Checked Then
             fs = fs Or Drawing.FontStyle.Bold
@@ -150,6 +152,24 @@ Partial Public NotInheritable Class ThematicIsolines
     End Sub
 #End Region
 #Region "Handles"
+    Private Sub ColorLine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorLine.Click
+        Dim cdialog As New ColorDialog
+        cdialog.Color = ColorLine.BackColor
+        cdialog.CustomColors = New Integer() {ColorTranslator.ToWin32(cdialog.Color)}
+        If cdialog.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+            ColorLine.BackColor = cdialog.Color
+        End If
+        cdialog.Dispose()
+    End Sub
+    Private Sub ColorFont_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorFont.Click
+        Dim cdialog As New ColorDialog
+        cdialog.Color = ColorFont.BackColor
+        cdialog.CustomColors = New Integer() {ColorTranslator.ToWin32(cdialog.Color)}
+        If cdialog.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+            ColorFont.BackColor = cdialog.Color
+        End If
+        cdialog.Dispose()
+    End Sub
     Private Sub CheckIsolines_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckIsolines.CheckedChanged
         CheckControls(CheckIsolines.Checked)
     End Sub

@@ -101,6 +101,10 @@ Public NotInheritable Class ThematicShading
             TextFullShade.Text = .MinBrightness.ToString("##0")
             TextMidLight.Text = .MidBrightness.ToString("##0")
             TextFullSun.Text = .MaxBrightness.ToString("##0")
+            TextScaleFactor.Text = .ScaleFactor.ToString()
+            TextScaleMultiplier.Text = .ScaleMultiplier.ToString()
+            TextColorCount.Text = .ColorCount.ToString()
+            CheckAutoScale.Checked = .ScaleAutomatic
 
             ' Check control setting
             CheckControls(myLayer.Thematic.Shading.Visible)

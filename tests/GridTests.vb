@@ -1,0 +1,120 @@
+Imports Draberio.MapControl.UI
+
+''' <summary>Issue jobs: grid and image layers, grid data, shading and isolines with their panels.</summary>
+Public Class GridTests
+
+    ''' <summary>A 4 x 3 grid of 10-unit cells from (100, 200); the cell in column 2, row 2 has no data.</summary>
+    Private Function GridFile() As String
+        Dim file As String = Path.Combine(TempDir, "dem.asc")
+        IO.File.WriteAllLines(file, {"ncols 4", "nrows 3", "xllcorner 100", "yllcorner 200", "cellsize 10", "NODATA_value -9999",
+                                     "1 2 3 4", "5 -9999 7 8", "9 10 11 12"})
+        Return file
+    End Function
+
+    Private Shared Function ColorAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
+        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
+        Return CanvasImage(map).GetPixel(p.X, p.Y)
+    End Function
+
+    <Fact>
+    Public Sub GridLayerReadsDrawsAndChangesItsCells()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(GridFile())
+        Assert.Equal(LayerTypes.Grid, l.LayerType)
+        Dim g As GridLayer = CType(l.Geography, GridLayer)
+        Assert.Equal(New Extent(100, 200, 140, 230), g.Extent)
+        Assert.Equal({4, 3}, {g.XDimension, g.YDimension})
+        Assert.Equal(10, g.XResolution)
+        Assert.Equal(-9999, g.NullValue)
+        l.Thematic.Interpolation = True
+        Assert.True(g.ZInterpolation)
+
+        ' Along the top row, from the first cell to the last.
+        Dim profile() As Point3D = g.ZProfile(New PointD(101, 229), New PointD(139, 229))
+        Assert.Equal({1.0, 2, 3, 4}, profile.Select(Function(p) p.Z))
+        Assert.Equal(110, profile(0).X)
+
+        With l.Thematic
+            Assert.Equal({"Z-data"}, .Data.Parameters)
+            Assert.Equal(12, .Data.Maximum)
+            .Classify(0, 12, 2)
+            .ColorRamp(Color.Red, Color.Blue)
+        End With
+        map.Redraw()
+        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 105, 225).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 135, 205).ToArgb)
+        Assert.Equal(Color.White.ToArgb, ColorAt(map, 115, 215).ToArgb)
+
+        Assert.True(l.Thematic.SetData({1}, {1}, {12.0}))
+        map.Redraw()
+        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 105, 225).ToArgb)
+    End Sub
+
+    <Fact>
+    Public Sub ImageLayerTakesItsPlaceFromTheWorldFile()
+        Dim png As String = Path.Combine(TempDir, "photo.png")
+        Using b As New Bitmap(4, 2)
+            For x As Integer = 0 To 3
+                b.SetPixel(x, 0, Color.Red) : b.SetPixel(x, 1, Color.Blue)
+            Next
+            b.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllLines(Path.ChangeExtension(png, ".pgw"), {"5", "0", "0", "-5", "1002.5", "2007.5"})
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(png)
+        Assert.Equal(LayerTypes.Image, l.LayerType)
+        Dim img As ImageLayer = CType(l.Geography, ImageLayer)
+        Assert.Equal(New Extent(1000, 2000, 1020, 2010), img.Extent)
+        Assert.Equal({4, 2, 5, 5}, {img.XDimension, img.YDimension, CInt(img.XResolution), CInt(img.YResolution)})
+        map.Redraw()
+        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 1010, 2008).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 1010, 2002).ToArgb)
+
+        File.Delete(Path.ChangeExtension(png, ".pgw"))
+        Assert.Equal(New Extent(0, 0, 4, 2), map.MapLayers.Add(png).LayerExtent)
+    End Sub
+
+    <Fact>
+    Public Sub ShadingAndIsolinesKeepTheirSettingsAndPanelsCommitThem()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(GridFile())
+        Dim shade As ThematicData.Shading = l.Thematic.Shading
+        shade.Azimuth = 90
+        shade.MinBrightness = 30
+        shade.ScaleAutomatic = False
+        shade.ScaleFactor = 2
+        Assert.Equal({90.0, 30.0, 2.0}, {l.Thematic.Shading.Azimuth, l.Thematic.Shading.MinBrightness, l.Thematic.Shading.ScaleFactor})
+        ' Z runs 1 to 12 over a grid 4 cells wide of 10 units: 10 * 4 / 11.
+        Assert.Equal(40 / 11, shade.GetScaleFactor, 9)
+        Dim iso As ThematicData.Isolines = l.Thematic.Isolines
+        iso.LineColor = Color.Green
+        iso.LineSize = 2
+        iso.LabelsVisible = True
+        iso.LabelDistance = 250
+        Assert.Equal(Color.Green.ToArgb, l.Thematic.Isolines.LineColor.ToArgb)
+        Assert.Equal(250, l.Thematic.Isolines.LabelDistance)
+
+        ' Opened and committed with no change, the panels change nothing.
+        Dim host As New Form
+        Dim shading As New ThematicShading With {.MapLayer = l}
+        Dim isolines As New ThematicIsolines With {.MapLayer = l}
+        host.Controls.Add(shading) : host.Controls.Add(isolines)
+        host.Show()
+        Dim fontBefore As Font = iso.LabelFont
+        shading.Commit() : isolines.Commit()
+        Assert.Equal({90.0, 30.0, 2.0}, {shade.Azimuth, shade.MinBrightness, shade.ScaleFactor})
+        Assert.False(shade.ScaleAutomatic)
+        Assert.Equal(16, shade.ColorCount)
+        Assert.True(iso.LabelsVisible)
+        Assert.Equal(2, iso.LineSize)
+        Assert.Equal(CDbl(fontBefore.Size), CDbl(iso.LabelFont.Size), 3)
+
+        ' A size picked from the list, "3 px", is committed.
+        Find(Of ComboBox)(isolines, "ComboLineSize").SelectedIndex = 2
+        Find(Of TextBox)(shading, "TextAzimuth").Text = "180"
+        shading.Commit() : isolines.Commit()
+        Assert.Equal(3, iso.LineSize)
+        Assert.Equal(180, shade.Azimuth)
+        host.Close()
+    End Sub
+End Class
