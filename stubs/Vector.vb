@@ -184,6 +184,40 @@ Namespace DraberioMap3
                 End If
                 DrawVector(g, d, v, fillColor, size)
             Next
+            If Style <> mplLabelStyle.mplLabelStyleNone Then DrawLabels(g, d)
+        End Sub
+
+        ''' <summary>
+        ''' Draws a label per feature: styles 1-3 show its data value, 64-66 its ID and 67-69 its
+        ''' name, above, aside or centred on the middle of its extent, in the label font and colour
+        ''' (Win32), turned by the baseline angle (tenths of a degree), over the border's fill and line.
+        ''' </summary>
+        Private Sub DrawLabels(ByVal g As Graphics, ByVal d As CDisplay)
+            Dim s As Integer = CInt(Style)
+            Dim position As Integer = If(s >= 64, (s - 64) Mod 3, s - 1)
+            Using f As Font = CType(Font, CFont).ToFont, b As New SolidBrush(ColorTranslator.FromWin32(Font.Color))
+                For i As Integer = 0 To Vectors.Count - 1
+                    Dim v As CVector = Vectors.myList(i)
+                    Dim text As String = If(s >= 67, v.Name, If(s >= 64, v.ID, If(Data.Valid, Data.FeatureValue(i).ToString(Data.Properties.ValueFormat), "")))
+                    If String.IsNullOrEmpty(text) Then Continue For
+                    Dim e As CExtent = v.FullExtent
+                    Dim at As PointF = d.ToPixel((e.xMin + e.xMax) / 2, (e.yMin + e.yMax) / 2)
+                    Dim size As SizeF = g.MeasureString(text, f)
+                    Dim box As New RectangleF(New PointF(-size.Width / 2, -size.Height / 2), size)
+                    If position = 0 Then box.Y -= size.Height
+                    If position = 1 Then box.X += size.Width / 2 + 4
+                    Dim state = g.Save()
+                    g.TranslateTransform(at.X, at.Y)
+                    g.RotateTransform(CSng(-Font.AngleBaseLine / 10))
+                    If Border.Style <> 0 Then
+                        Using fb As New SolidBrush(ColorTranslator.FromOle(Border.Fill.Color)), lp As New Pen(ColorTranslator.FromOle(Border.Line.Color))
+                            If Border.Style = 3 Then g.FillEllipse(fb, box) : g.DrawEllipse(lp, box) Else g.FillRectangle(fb, box) : g.DrawRectangle(lp, box.X, box.Y, box.Width, box.Height)
+                        End Using
+                    End If
+                    g.DrawString(text, f, b, box.Location)
+                    g.Restore(state)
+                Next
+            End Using
         End Sub
 
         Private Sub DrawVector(ByVal g As Graphics, ByVal d As CDisplay, ByVal v As CVector, ByVal fillColor As Color, ByVal size As Double)

@@ -271,13 +271,15 @@ Namespace UI
                     d.FontName = myLayer.PointSymbol.Font.Name
                     d.Character = myLayer.PointSymbol.Character
                     If d.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                        myLayer.PointSymbol.Font = New Font(d.FontName, myLayer.PointSymbol.Font.Size, GraphicsUnit.Pixel)
+                        myLayer.PointSymbol.Character = d.Character
                     End If
                 Case 5
                     Dim d As OpenFileDialog = New OpenFileDialog
                     d.FileName = myLayer.PointSymbol.Picture
                     d.Filter = "Image Files (*.wmf, *.gif, *.bmp, *.jpg, *.jpeg)|*.wmf;*.gif;*.bmp;*.jpg;*.jpeg"
                     d.Title = "Select an image file"
-                    If d.ShowDialog = DialogResult.OK Then ButtonSymbol.Tag = d.FileName
+                    If d.ShowDialog = DialogResult.OK Then myLayer.PointSymbol.Picture = d.FileName
                     d.Dispose()
             End Select
             If Me.Enabled Then Call UpdateTree()

@@ -1,0 +1,190 @@
+Imports Draberio.MapControl.UI
+
+''' <summary>Issue jobs: layer styles, symbols and labels; layer properties, the layer tree and the layers dialog.</summary>
+Public Class LayerTests
+
+    Private Shared Function Show(ByVal c As Control) As Form
+        Dim host As New Form With {.ClientSize = New Size(500, 500)}
+        c.Dock = DockStyle.Fill
+        host.Controls.Add(c)
+        host.Show()
+        Return host
+    End Function
+
+    Private Shared Function PixelAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
+        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
+        Return CanvasImage(map).GetPixel(p.X, p.Y)
+    End Function
+
+    <Fact>
+    Public Sub LayerStyleShowsAndCommitsTheStyleThatARedrawUses()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(MakeShapefile("big", Square(0, 0, 100)))
+        Dim style As New LayerStyle With {.MapLayer = l}
+        Dim host As Form = Show(style)
+        Assert.Equal("big.shp", Find(Of TextBox)(style, "TextName").Text)
+        Find(Of TextBox)(style, "TextName").Text = "Field"
+        Find(Of ComboBox)(style, "ComboFill").SelectedIndex = FillStyles.Cross
+        Find(Of Control)(style, "ColorFill").BackColor = Color.Blue
+        Find(Of Control)(style, "ColorLine").BackColor = Color.Red
+        Find(Of ComboBox)(style, "ComboLineSize").Text = "3 px"
+        Find(Of CheckBox)(style, "CheckSelectable").Checked = False
+        style.Commit()
+        Assert.Equal("Field", l.Name)
+        Assert.Equal(FillStyles.Cross, l.FillStyle)
+        Assert.Equal(-3, l.LineSize)
+        Assert.False(l.Selectable)
+        map.Redraw()
+        ' A cross hatch: blue lines over the background inside, a red outline.
+        Dim inside As New List(Of Integer)
+        For x As Integer = 0 To 20
+            inside.Add(PixelAt(map, 40 + x * 0.25, 50).ToArgb)
+        Next
+        Assert.Contains(Color.Blue.ToArgb, inside)
+        Assert.Contains(Color.White.ToArgb, inside)
+        Assert.Equal(Color.Red.ToArgb, PixelAt(map, 0.1, 50).ToArgb)
+
+        ' Outside its scale range the layer is not drawn.
+        Find(Of TextBox)(style, "TextScaleMax").Text = "0.01"
+        style.Commit()
+        map.Redraw()
+        Assert.Equal(Color.White.ToArgb, PixelAt(map, 0.1, 50).ToArgb)
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FontSymbolChosenInTheTrueTypeDialogReachesThePointSymbol()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(Points())
+        Dim style As New LayerStyle With {.MapLayer = l}
+        Dim host As Form = Show(style)
+        Find(Of ComboBox)(style, "ComboSymbol").SelectedIndex = 4
+        Dim chosen As Char
+        Dismissing(Sub() Find(Of Button)(style, "ButtonSymbol").PerformClick(), Sub(f)
+                                                                                   Find(Of DataGrid)(f, "GridCharacters").CurrentCell = New DataGridCell(1, 3)
+                                                                                   chosen = CChar(f.GetType.GetField("Character").GetValue(f))
+                                                                                   ClickButton(f, "OK")
+                                                                               End Sub)
+        style.Commit()
+        Assert.NotEqual(" "c, chosen)
+        Assert.Equal(PointSymbol.SymbolStyles.Font, l.PointSymbol.Style)
+        Assert.Equal(chosen, l.PointSymbol.Character)
+        l.PointSymbol.Size = -20
+        Assert.True(map.Redraw())
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LabelPropertiesCommitTheLabelsARedrawDraws()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim l As Layer = map.MapLayers.Add(MakeShapefile("big", Square(0, 0, 100)))
+        l.FillStyle = FillStyles.Transparant
+        Dim labels As New LabelProperties With {.MapLayer = l}
+        Dim host As Form = Show(labels)
+        Find(Of ComboBox)(labels, "ComboParameter").SelectedIndex = 2
+        Find(Of ComboBox)(labels, "ComboPosition").SelectedIndex = 2
+        Find(Of ComboBox)(labels, "ComboFontSize").Text = "24"
+        Find(Of CheckBox)(labels, "CheckBold").Checked = True
+        Find(Of Control)(labels, "ColorFont").BackColor = Color.Red
+        labels.Commit()
+        Assert.Equal(TextLabel.LabelStyles.NameCenter, l.TextLabel.Style)
+        Assert.Equal(Color.Red.ToArgb, l.TextLabel.Color.ToArgb)
+        Assert.True(l.TextLabel.Font.Bold)
+        map.Redraw()
+        Assert.True(HasColor(CanvasImage(map), Color.Red))
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LayerPropertiesShowTheTabsThatFitAndTheDialogCommitsOnOK()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim shp As String = Polygons()
+        Dim plain As Layer = map.MapLayers.Add(Points())
+        Dim withData As Layer = map.MapLayers.Add(shp, Path.ChangeExtension(shp, ".dbf"), "data")
+        Dim props As New LayerProperties
+        Dim host As Form = Show(props)
+        Dim tabs = Function() Find(Of TabControl)(props, "TabPages").TabPages.Cast(Of TabPage).Select(Function(t) t.Name).ToArray
+        props.MapLayer = plain
+        Assert.Equal({"TabStyle", "TabLabels", "TabCoordinates"}, tabs())
+        Assert.StartsWith(" Vector file: POINTS.SHP", Find(Of TextBox)(props, "TextFile").Text)
+        props.MapLayer = withData
+        Assert.Equal({"TabStyle", "TabLabels", "TabData", "TabCoordinates"}, tabs())
+        host.Close()
+
+        For Each answer In {"Cancel", "OK"}
+            Dim d As New LayerDialog With {.MapLayer = plain}
+            Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                                  Find(Of TextBox)(f, "TextName").Text = "Renamed"
+                                                  ClickButton(f, answer)
+                                              End Sub)
+            Assert.Equal(If(answer = "OK", "Renamed", "points.shp"), plain.Name)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LayerTreeShowsHidesSelectsRemovesAndRollsBack()
+        Dim map As MapControl = NewMap(400, 300)
+        map.MapLayers.Add(Polygons())
+        map.MapLayers.Add(Points())
+        Dim tree As New LayerTree With {.MapControl = map}
+        Dim host As Form = Show(tree)
+        Dim changed As New List(Of Object), selected As New List(Of Object)
+        AddHandler tree.MapLayerChanged, Sub(s, e) changed.Add(e.Obj)
+        AddHandler tree.MapLayerSelected, Sub(s, e) selected.Add(e.Obj)
+        Dim nodes As TreeNodeCollection = Find(Of TreeView)(tree, "TreeView").Nodes
+        Assert.Equal({"points.shp", "polygons.shp"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Assert.NotNull(Find(Of TreeView)(tree, "TreeView").ImageList.Images(2))
+
+        nodes(1).Checked = False
+        Assert.False(map.MapLayers(0).Visible)
+        Assert.Equal("polygons.shp", CType(changed.Single, Layer).Name)
+        Find(Of TreeView)(tree, "TreeView").SelectedNode = nodes(1)
+        Assert.Equal("polygons.shp", CType(selected.Last, Layer).Name)
+
+        ' Rollback restores what Commit stored.
+        tree.Commit()
+        map.MapLayers(0).Name = "changed"
+        tree.Rollback()
+        Assert.Equal("polygons.shp", map.MapLayers(0).Name)
+
+        ' Mono's message box disables the other forms, and the tree rebuilds its nodes when
+        ' disabled: the tree leaves its form before the question.
+        host.Controls.Remove(tree)
+        Find(Of TreeView)(tree, "TreeView").SelectedNode = nodes(0)
+        Dim asked = Dismissing(Sub() CallProtected(Find(Of TreeView)(tree, "TreeView"), "OnKeyUp", New KeyEventArgs(Keys.Delete)), Sub(f) ClickButton(f, "Yes"))
+        Assert.Equal({"Confirm Remove Layer"}, asked)
+        Assert.Equal(1, map.MapLayers.Count)
+        Assert.Equal("polygons.shp", map.MapLayers(0).Name)
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LayersDialogMovesAndDeletesOnOKAndRollsBackOnCancel()
+        Dim map As MapControl = NewMap(400, 300)
+        map.MapLayers.Add(Polygons())
+        map.MapLayers.Add(Points())
+        Dim press = Sub(f As Form, image As Integer)
+                        Dim bar As ToolBar = Find(Of ToolBar)(f, "ToolBarLayers")
+                        CallProtected(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(bar.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = image)))
+                    End Sub
+        For Each answer In {"Cancel", "OK"}
+            Dim d As New LayersDialog With {.MapControl = map}
+            Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                                  Dim tree As TreeView = Find(Of TreeView)(f, "TreeView")
+                                                  tree.SelectedNode = tree.Nodes(0)
+                                                  press(f, 4)
+                                                  Assert.Equal("polygons.shp", tree.Nodes(0).Text)
+                                                  ClickButton(f, answer)
+                                              End Sub)
+            Assert.Equal(If(answer = "OK", "points.shp", "polygons.shp"), map.MapLayers(0).Name)
+        Next
+        Dim last As New LayersDialog With {.MapControl = map}
+        Dismissing(Sub() last.ShowDialog(), Sub(f)
+                                                 Dim tree As TreeView = Find(Of TreeView)(f, "TreeView")
+                                                 tree.SelectedNode = tree.Nodes(1)
+                                                 press(f, 2)
+                                                 ClickButton(f, "OK")
+                                             End Sub)
+        Assert.Equal(1, map.MapLayers.Count)
+    End Sub
+End Class
