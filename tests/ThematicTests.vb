@@ -142,6 +142,40 @@ Public Class ThematicTests
     End Sub
 
     <Fact>
+    Public Sub AdvancedDialogSetsSymbolSizesAndSpecialRanges()
+        Dim map As MapControl = NewMap(400, 300)
+        Dim shp As String = Points()
+        Dim l As Layer = map.MapLayers.Add(shp, Path.ChangeExtension(shp, ".dbf"), "places")
+        l.Thematic.Classify(0, 40, 4)
+        Dim d As New ThematicAdvancedDialog With {.MapLayer = l}
+        Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                              Find(Of ComboBox)(f, "ComboThematic").SelectedIndex = 2
+                                              Find(Of TextBox)(f, "TextFirstSize").Text = "4"
+                                              Find(Of TextBox)(f, "TextLastSize").Text = "28"
+                                              Find(Of CheckBox)(f, "CheckZero").Checked = True
+                                              Find(Of TextBox)(f, "TextZeroRange").Text = "15"
+                                              Find(Of Control)(f, "ColorZero").BackColor = Color.Lime
+                                              ClickButton(f, "OK")
+                                          End Sub)
+        With l.Thematic
+            Assert.True(.SymbolSizeThematic)
+            Assert.False(.SymbolColorThematic)
+            Assert.Equal({4, 28}, {.SymbolSizeFirst, .SymbolSizeLast})
+            Assert.True(.ZeroRange.Enabled)
+            Assert.Equal(-15, .ZeroRange.Min)
+        End With
+        map.SetDisplayExtent(0, 0, 100, 50)
+        map.Redraw()
+        ' The point of value 10 falls in the zero range; the one of value 30 is drawn 28 pixels wide, the one of 20 only 20.
+        Dim at = Function(x As Double, y As Double) map.PointToClient(New PointD(x, y))
+        Assert.Equal(Color.Lime.ToArgb, CanvasImage(map).GetPixel(at(10, 10).X, at(10, 10).Y).ToArgb)
+        Dim big As System.Drawing.Point = at(60, 25)
+        Assert.NotEqual(Color.White.ToArgb, CanvasImage(map).GetPixel(big.X + 12, big.Y).ToArgb)
+        Dim small As System.Drawing.Point = at(90, 40)
+        Assert.Equal(Color.White.ToArgb, CanvasImage(map).GetPixel(small.X + 12, small.Y).ToArgb)
+    End Sub
+
+    <Fact>
     Public Sub DataNavigateStepsThroughTimeAndParameters()
         Dim l As Layer = Nothing
         Dim map As MapControl = DataMap(l)
