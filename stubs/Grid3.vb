@@ -233,26 +233,11 @@ Namespace DraberioGrid3
             Next
         End Sub
 
-        Friend Overrides Function LegendRows() As List(Of KeyValuePair(Of String, Integer))
-            Dim rows As List(Of KeyValuePair(Of String, Integer)) = MyBase.LegendRows
-            If ZData.Valid AndAlso ZData.Visible Then
-                For j As Integer = 1 To ZData.Properties.NrOfClasses
-                    rows.Add(New KeyValuePair(Of String, Integer)(ZData.Properties.Label(j), j))
-                Next
-            End If
-            Return rows
-        End Function
-
-        Friend Overrides Sub DrawSwatch(ByVal g As Graphics, ByVal r As Rectangle, ByVal ClassIndex As Integer)
-            If ClassIndex = 0 Then
-                MyBase.DrawSwatch(g, r, 0)
-            Else
-                Using b As New SolidBrush(ColorTranslator.FromOle(ZData.Properties.Color(ClassIndex)))
-                    g.FillRectangle(b, r)
-                End Using
-                g.DrawRectangle(Pens.Black, r)
-            End If
-        End Sub
+        Friend Overrides ReadOnly Property Classes() As CDataProperties
+            Get
+                Return If(ZData.Valid AndAlso ZData.Visible, ZData.Properties, Nothing)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -82,13 +82,33 @@ Namespace DraberioMap3
             Return True
         End Function
 
-        ''' <summary>Legend rows: the layer's name (class 0), then any classes with their labels.</summary>
-        Friend Overridable Function LegendRows() As List(Of KeyValuePair(Of String, Integer))
-            Return New List(Of KeyValuePair(Of String, Integer)) From {New KeyValuePair(Of String, Integer)(Name, 0)}
+        ''' <summary>The classification of the data the layer shows; Nothing when it shows none.</summary>
+        Friend Overridable ReadOnly Property Classes() As CDataProperties
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        ''' <summary>Legend rows: the layer's name (class 0), then its classes with their labels.</summary>
+        Friend Function LegendRows() As List(Of KeyValuePair(Of String, Integer))
+            Dim rows As New List(Of KeyValuePair(Of String, Integer)) From {New KeyValuePair(Of String, Integer)(Name, 0)}
+            If Classes IsNot Nothing Then
+                For j As Integer = 1 To Classes.NrOfClasses
+                    rows.Add(New KeyValuePair(Of String, Integer)(Classes.Label(j), j))
+                Next
+            End If
+            Return rows
         End Function
 
-        ''' <summary>Draws the swatch of a legend row (class 0: the layer's own fill and line).</summary>
-        Friend Overridable Sub DrawSwatch(ByVal g As Graphics, ByVal r As Rectangle, ByVal ClassIndex As Integer)
+        ''' <summary>Draws the swatch of a legend row: class 0 in the layer's own fill and line, a class in its colour.</summary>
+        Friend Sub DrawSwatch(ByVal g As Graphics, ByVal r As Rectangle, ByVal ClassIndex As Integer)
+            If ClassIndex > 0 Then
+                Using b As New SolidBrush(ColorTranslator.FromOle(Classes.Color(ClassIndex)))
+                    g.FillRectangle(b, r)
+                End Using
+                g.DrawRectangle(Pens.Black, r)
+                Return
+            End If
             Using b As Brush = FillBrush(ColorTranslator.FromOle(Fill.Color))
                 If b IsNot Nothing Then g.FillRectangle(b, r)
             End Using

@@ -242,26 +242,11 @@ Namespace DraberioMap3
             End Using
         End Sub
 
-        Friend Overrides Function LegendRows() As List(Of KeyValuePair(Of String, Integer))
-            Dim rows As List(Of KeyValuePair(Of String, Integer)) = MyBase.LegendRows
-            If Data.Valid AndAlso Data.Visible Then
-                For j As Integer = 1 To Data.Properties.NrOfClasses
-                    rows.Add(New KeyValuePair(Of String, Integer)(Data.Properties.Label(j), j))
-                Next
-            End If
-            Return rows
-        End Function
-
-        Friend Overrides Sub DrawSwatch(ByVal g As Graphics, ByVal r As Rectangle, ByVal ClassIndex As Integer)
-            If ClassIndex = 0 Then
-                MyBase.DrawSwatch(g, r, 0)
-            Else
-                Using b As New SolidBrush(ColorTranslator.FromOle(Data.Properties.Color(ClassIndex)))
-                    g.FillRectangle(b, r)
-                End Using
-                g.DrawRectangle(Pens.Black, r)
-            End If
-        End Sub
+        Friend Overrides ReadOnly Property Classes() As CDataProperties
+            Get
+                Return If(Data.Valid AndAlso Data.Visible, Data.Properties, Nothing)
+            End Get
+        End Property
     End Class
 
     ''' <summary>Draws point symbols: square, circle, triangle, star, a font character or a picture.</summary>

@@ -11,11 +11,6 @@ Public Class GridTests
         Return file
     End Function
 
-    Private Shared Function ColorAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
-        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
-        Return CanvasImage(map).GetPixel(p.X, p.Y)
-    End Function
-
     <Fact>
     Public Sub GridLayerReadsDrawsAndChangesItsCells()
         Dim map As MapControl = NewMap(400, 300)
@@ -41,13 +36,13 @@ Public Class GridTests
             .ColorRamp(Color.Red, Color.Blue)
         End With
         map.Redraw()
-        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 105, 225).ToArgb)
-        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 135, 205).ToArgb)
-        Assert.Equal(Color.White.ToArgb, ColorAt(map, 115, 215).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, PixelAt(map, 105, 225).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, PixelAt(map, 135, 205).ToArgb)
+        Assert.Equal(Color.White.ToArgb, PixelAt(map, 115, 215).ToArgb)
 
         Assert.True(l.Thematic.SetData({1}, {1}, {12.0}))
         map.Redraw()
-        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 105, 225).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, PixelAt(map, 105, 225).ToArgb)
     End Sub
 
     <Fact>
@@ -67,8 +62,8 @@ Public Class GridTests
         Assert.Equal(New Extent(1000, 2000, 1020, 2010), img.Extent)
         Assert.Equal({4, 2, 5, 5}, {img.XDimension, img.YDimension, CInt(img.XResolution), CInt(img.YResolution)})
         map.Redraw()
-        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 1010, 2008).ToArgb)
-        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 1010, 2002).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, PixelAt(map, 1010, 2008).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, PixelAt(map, 1010, 2002).ToArgb)
 
         File.Delete(Path.ChangeExtension(png, ".pgw"))
         Assert.Equal(New Extent(0, 0, 4, 2), map.MapLayers.Add(png).LayerExtent)

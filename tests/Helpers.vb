@@ -148,6 +148,12 @@ Public Module Helpers
         Return False
     End Function
 
+    ''' <summary>The colour the canvas shows at a map point.</summary>
+    Public Function PixelAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
+        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
+        Return CanvasImage(map).GetPixel(p.X, p.Y)
+    End Function
+
     ''' <summary>The canvas bitmap of the control.</summary>
     Public Function CanvasImage(ByVal map As MapControl) As Bitmap
         Return CType(CType(map.MapCanvas, PictureBox).Image, Bitmap)

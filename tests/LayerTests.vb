@@ -11,11 +11,6 @@ Public Class LayerTests
         Return host
     End Function
 
-    Private Shared Function PixelAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
-        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
-        Return CanvasImage(map).GetPixel(p.X, p.Y)
-    End Function
-
     <Fact>
     Public Sub LayerStyleShowsAndCommitsTheStyleThatARedrawUses()
         Dim map As MapControl = NewMap(400, 300)

@@ -11,11 +11,6 @@ Public Class ThematicTests
         Return map
     End Function
 
-    Private Shared Function ColorAt(ByVal map As MapControl, ByVal x As Double, ByVal y As Double) As Color
-        Dim p As System.Drawing.Point = map.PointToClient(New PointD(x, y))
-        Return CanvasImage(map).GetPixel(p.X, p.Y)
-    End Function
-
     <Fact>
     Public Sub DataFileColoursTheFeaturesByClass()
         Dim l As Layer = Nothing
@@ -29,13 +24,13 @@ Public Class ThematicTests
             .ColorRamp(Color.Red, Color.Blue)
         End With
         map.Redraw()
-        Assert.Equal(Color.Red.ToArgb, ColorAt(map, 25, 25).ToArgb)
-        Assert.Equal(Color.Blue.ToArgb, ColorAt(map, 75, 25).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, PixelAt(map, 25, 25).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, PixelAt(map, 75, 25).ToArgb)
 
         ' A transparent no-data range leaves the feature out.
         l.Thematic.NoData = New ThematicData.NoDataRange With {.Enabled = True, .Min = 15, .Max = 25, .Transparent = True}
         map.Redraw()
-        Assert.Equal(Color.White.ToArgb, ColorAt(map, 75, 25).ToArgb)
+        Assert.Equal(Color.White.ToArgb, PixelAt(map, 75, 25).ToArgb)
 
         ' Values set directly, by ID.
         Assert.True(l.Thematic.SetData({"2", "1"}, {5.0, 50.0}))
@@ -137,7 +132,7 @@ Public Class ThematicTests
         panel.Commit()
         Assert.Equal(Color.Red.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
         map.Redraw()
-        Assert.Equal(l.Thematic.DataRanges(2).Color.ToArgb, ColorAt(map, 75, 25).ToArgb)
+        Assert.Equal(l.Thematic.DataRanges(2).Color.ToArgb, PixelAt(map, 75, 25).ToArgb)
         host.Close()
     End Sub
 
