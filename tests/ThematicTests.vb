@@ -185,15 +185,17 @@ Public Class ThematicTests
         Dim said As New List(Of String)
         AddHandler nav.Navigate, Sub(s, e) said.Add(CStr(e.Obj))
         Dim data As ThematicData = l.Thematic.Data
+        Dim bar As ToolBar = Find(Of ToolBar)(nav, "ToolBar")
+        Dim press = Sub(tag As String) CallProtected(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(bar.Buttons.Cast(Of ToolBarButton).First(Function(b) CStr(b.Tag) = tag)))
 
-        nav.NextStep()
+        press("next")
         Assert.Equal(2, data.TimeStep)
         Assert.Equal("P - Time step 2", said.Last)
-        nav.LastStep()
+        press("end")
         Assert.Equal(3, data.TimeStep)
-        nav.FirstStep()
+        press("begin")
         Assert.Equal(1, data.TimeStep)
-        nav.PreviousStep()
+        press("previous")
         Assert.Equal(1, data.TimeStep)
         nav.Timestep = 9
         Assert.Equal(3, nav.Timestep)
@@ -201,9 +203,12 @@ Public Class ThematicTests
         ' Playing forward in a loop wraps from the last step to the first.
         nav.PlayLoop = True
         nav.Interval = 50
-        nav.ForwardPlay()
-        Pump(80)
-        nav.StopPlay()
+        press("forward")
+        Dim until As Date = Date.Now.AddSeconds(3)
+        Do While data.TimeStep = 3 AndAlso Date.Now < until
+            Pump(5)
+        Loop
+        press("stop")
         Assert.Equal(1, data.TimeStep)
 
         nav.Parameter = 5
