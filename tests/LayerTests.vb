@@ -128,6 +128,16 @@ Public Class LayerTests
         AddHandler tree.MapLayerSelected, Sub(s, e) selected.Add(e.Obj)
         Dim nodes As TreeNodeCollection = Find(Of TreeView)(tree, "TreeView").Nodes
         Assert.Equal({"points.shp", "polygons.shp"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        ' Dragging the top node onto the one below puts its layer below.
+        Dim reordered As Integer = 0
+        AddHandler tree.MapLayersChanged, Sub(s, e) reordered += 1
+        Dim top As Rectangle = nodes(0).Bounds
+        DragWithMouse(Find(Of TreeView)(tree, "TreeView"), New System.Drawing.Point(top.X + 5, top.Y + top.Height \ 2), 0, top.Height)
+        Assert.Equal(1, reordered)
+        Assert.Equal("points.shp", map.MapLayers(0).Name)
+        Assert.Equal({"polygons.shp", "points.shp"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        map.MapLayers.Move(0, 1)
+        tree.MapControl = map
         Assert.NotNull(Find(Of TreeView)(tree, "TreeView").ImageList.Images(2))
 
         nodes(1).Checked = False
