@@ -489,8 +489,8 @@ Public NotInheritable Class Layer
     End Function
 
     ''' <summary>
-    ''' Linienstil, -farbe und -stärke (negativ: Pixel); kept by the engine layer's Line, colours
-    ''' as OLE colours.
+    ''' Line style, colour and size (negative: pixels), kept by the engine layer's Line; colours
+    ''' are stored as OLE colours.
     ''' </summary>
     Public Property LineStyle() As LineStyles
         Get
@@ -520,7 +520,7 @@ Public NotInheritable Class Layer
     End Property
 
     ''' <summary>
-    ''' Füllstil und -farbe; kept by the engine layer's Fill.
+    ''' Fill style and colour, kept by the engine layer's Fill.
     ''' </summary>
     Public Property FillStyle() As FillStyles
         Get

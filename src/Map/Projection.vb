@@ -12,7 +12,7 @@ Public NotInheritable Class Projection
     Private Com As CProjection
 
     ''' <summary>
-    ''' Projiziert von einer Eingabe- in eine Ausgabeprojektion, as ProjectionDialog gives them
+    ''' Projects from an input into an output projection, given as ProjectionDialog gives them
     ''' (e.g. "proj=utm datum=WGS84 ellps=WGS84 zone=32").
     ''' </summary>
     Public Sub New(ByVal InputProjection As String, ByVal OutputProjection As String)
