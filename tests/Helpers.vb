@@ -14,8 +14,6 @@ Public Module Helpers
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
                                        If f.Modal AndAlso Not titles.Contains(f.Text & "#" & f.GetHashCode) Then
                                            titles.Add(f.Text & "#" & f.GetHashCode)
-                                           ' Mono validates disabled boxes too on closing, which some dialogs refuse while empty.
-                                           AddHandler f.FormClosing, Sub(s2, e2) e2.Cancel = False
                                            ' Run from the form's queue, so that the timer ticks again in the dialogs it opens.
                                            Dim form As Form = f
                                            form.BeginInvoke(New Action(Sub()

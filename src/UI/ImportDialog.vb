@@ -90,6 +90,8 @@ Public Class ImportDialog
             TextYmax.Enabled = False
             TextYmax.Text = ""
             TextYmax.BackColor = Me.BackColor
+            ' Mono validates disabled boxes too, and an empty one would keep the dialog open.
+            For Each t As TextBox In {TextXmin, TextYmin, TextXmax, TextYmax} : t.CausesValidation = t.Enabled : Next
         End If
     End Sub
 
@@ -106,6 +108,7 @@ Public Class ImportDialog
         TextYmax.Enabled = RadioSetRange.Checked
         TextYmax.Text = ""
         TextYmax.BackColor = ComboUnits.BackColor
+        For Each t As TextBox In {TextXmin, TextYmin, TextXmax, TextYmax} : t.CausesValidation = t.Enabled : Next
     End Sub
 
     ''' <summary>
