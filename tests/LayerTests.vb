@@ -183,13 +183,22 @@ Public Class LayerTests
                                               End Sub)
             Assert.Equal(If(answer = "OK", "points.shp", "polygons.shp"), map.MapLayers(0).Name)
         Next
+        ' Add a shapefile (with its .dbf as data) through the file dialog, then delete the bottom layer.
+        Dim added As String = MakeShapefile("added", Square(0, 0, 5))
         Dim last As New LayersDialog With {.MapControl = map}
         Dismissing(Sub() last.ShowDialog(), Sub(f)
-                                                 Dim tree As TreeView = Find(Of TreeView)(f, "TreeView")
-                                                 tree.SelectedNode = tree.Nodes(1)
-                                                 press(f, 2)
-                                                 ClickButton(f, "OK")
+                                                 If TypeOf f Is LayersDialog Then
+                                                     press(f, 1)
+                                                     Dim tree As TreeView = Find(Of TreeView)(f, "TreeView")
+                                                     tree.SelectedNode = tree.Nodes(2)
+                                                     press(f, 2)
+                                                     ClickButton(f, "OK")
+                                                 Else
+                                                     f.Controls.OfType(Of ComboBox).First(Function(c) Not c.Text.Contains("(*.")).Text = added
+                                                     ClickButton(f, "Open")
+                                                 End If
                                              End Sub)
-        Assert.Equal(1, map.MapLayers.Count)
+        Assert.Equal({"polygons.shp", "added.shp"}, {map.MapLayers(0).Name, map.MapLayers(1).Name})
+        Assert.True(map.MapLayers(1).Thematic.Valid)
     End Sub
 End Class

@@ -95,6 +95,27 @@ Public Class ThematicTests
             Assert.Equal(Color.Red.ToArgb, .DataRanges(0).Color.ToArgb)
             Assert.True(.UseLegendFiles = False)
             Assert.Equal(legend, .LegendFile)
+
+            ' The properties panel loads a legend file's section picked in a list.
+            .ColorRamp(Color.Black, Color.White)
+            Dim panel As New ThematicProperties With {.MapLayer = l}
+            Dim host As New Form
+            host.Controls.Add(panel)
+            host.Show()
+            Dim listed As New List(Of String)
+            Dismissing(Sub() Find(Of Button)(panel, "ButtonLoad").PerformClick(), Sub(f)
+                                                                                      If TypeOf f Is ListForm Then
+                                                                                          listed.AddRange(Find(Of ListBox)(f, "ListBox").Items.Cast(Of String))
+                                                                                          Find(Of ListBox)(f, "ListBox").SelectedItem = "B"
+                                                                                          ClickButton(f, "OK")
+                                                                                      Else
+                                                                                          ' The file dialog starts at the legend file the layer has.
+                                                                                          ClickButton(f, "Open")
+                                                                                      End If
+                                                                                  End Sub)
+            Assert.Equal({"B"}, listed)
+            Assert.Equal(Color.Red.ToArgb, .DataRanges(0).Color.ToArgb)
+            host.Close()
         End With
     End Sub
 

@@ -5,7 +5,7 @@ Namespace UI
     Public Class ListForm
         Inherits System.Windows.Forms.Form
 
-        Friend WithEvents ListBox As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
+        Friend WithEvents ListBox As New ListBox With {.Name = "ListBox", .Dock = DockStyle.Fill, .IntegralHeight = False}
         Friend WithEvents ButtonOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
         Friend WithEvents ButtonCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
 
