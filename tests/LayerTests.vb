@@ -48,7 +48,7 @@ Public Class LayerTests
     End Sub
 
     <Fact>
-    Public Sub FontSymbolChosenInTheTrueTypeDialogReachesThePointSymbol()
+    Public Sub FontAndPictureSymbolsChosenInTheirDialogsReachThePointSymbol()
         Dim map As MapControl = NewMap(400, 300)
         Dim l As Layer = map.MapLayers.Add(Points())
         Dim style As New LayerStyle With {.MapLayer = l}
@@ -66,6 +66,25 @@ Public Class LayerTests
         Assert.Equal(chosen, l.PointSymbol.Character)
         l.PointSymbol.Size = -20
         Assert.True(map.Redraw())
+
+        ' A picture symbol chosen in the file dialog is drawn at the points.
+        Dim picture As String = Path.Combine(TempDir, "symbol.bmp")
+        Using b As New Bitmap(4, 4)
+            Using g As Graphics = Graphics.FromImage(b)
+                g.Clear(Color.Magenta)
+            End Using
+            b.Save(picture, Imaging.ImageFormat.Bmp)
+        End Using
+        Find(Of ComboBox)(style, "ComboSymbol").SelectedIndex = 5
+        Dismissing(Sub() Find(Of Button)(style, "ButtonSymbol").PerformClick(), Sub(f)
+                                                                                   f.Controls.OfType(Of ComboBox).First(Function(c) Not c.Text.Contains("(*.")).Text = picture
+                                                                                   ClickButton(f, "Open")
+                                                                               End Sub)
+        style.Commit()
+        Assert.Equal(picture, l.PointSymbol.Picture)
+        map.SetDisplayExtent(0, 0, 100, 50)
+        map.Redraw()
+        Assert.Equal(Color.Magenta.ToArgb, PixelAt(map, 60, 25).ToArgb)
         host.Close()
     End Sub
 
