@@ -754,6 +754,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
     Public Sub Close()
         Try
             If Me.myDisplay IsNot Nothing Then
+                myCanvas.Image = Nothing
                 Me.myDisplay.Dispose()
             End If
             ' The old display is disposed before a fresh map instance and display replace it.
@@ -1636,6 +1637,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                 Case MouseActions.Center
                     ' Once a Center press moves more than 2 pixels, it turns into a drag-pan.
                     If (Math.Abs(e.X - myDragPoint.X) > 2) Or (Math.Abs(e.Y - myDragPoint.Y) > 2) Then
+                        myMousePending = MouseActions.Pan
                         myCanvas.AllowDrop = True
                         myCanvas.DoDragDrop(myCanvas.Name, DragDropEffects.Move)
                     End If

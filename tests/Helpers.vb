@@ -101,15 +101,14 @@ Public Module Helpers
 
     ''' <summary>
     ''' Drags with the X server's real pointer (xdotool) from a client point of a control by dx and
-    ''' dy pixels in small steps, so that the drag and drop runs as a user's would. A last click ends
-    ''' a drag whose release came before the drag had started.
+    ''' dy pixels in small steps, so that the drag and drop runs as a user's would.
     ''' </summary>
     Public Sub DragWithMouse(ByVal target As Control, ByVal from As System.Drawing.Point, ByVal dx As Integer, Optional ByVal dy As Integer = 0)
         target.FindForm.Location = New System.Drawing.Point(0, 0)
         Pump(200)
         Dim s As System.Drawing.Point = target.PointToScreen(from)
         Dim steps As String = String.Join("; ", Enumerable.Range(1, 10).Select(Function(i) String.Format("xdotool mousemove {0} {1}; sleep 0.1", s.X + dx * i \ 10, s.Y + dy * i \ 10)))
-        Dim p As Process = Process.Start("bash", String.Format("-c ""xdotool mousemove {0} {1}; sleep 0.2; xdotool mousedown 1; sleep 0.2; {2}; sleep 0.2; xdotool mouseup 1; sleep 1; xdotool click 1""", s.X, s.Y, steps))
+        Dim p As Process = Process.Start("bash", String.Format("-c ""xdotool mousemove {0} {1}; sleep 0.2; xdotool mousedown 1; sleep 0.2; {2}; sleep 0.2; xdotool mouseup 1; sleep 1""", s.X, s.Y, steps))
         Do Until p.HasExited
             Pump(20)
         Loop

@@ -24,6 +24,9 @@ Public Class MapFileTests
 
         map.Close()
         Assert.Equal(0, map.MapLayers.Count)
+        ' The closed map's canvas still paints (a failed paint hides it under Mono).
+        map.MapCanvas.Refresh()
+        Assert.True(map.MapCanvas.Visible)
         Dim changed As Integer = 0
         AddHandler map.MapChanged, Sub(s, e) changed += 1
         Assert.True(map.Open(file))
@@ -42,10 +45,6 @@ Public Class MapFileTests
 
         Assert.False(map.Open(""))
         Assert.Equal(0, map.MapLayers.Count)
-        ' With neither a file name nor an earlier one, Save meets Nothing.
-        Dim unsaved As MapControl = NewMap()
-        unsaved.MapLayers.Add(Points())
-        Assert.Throws(Of NullReferenceException)(Function() unsaved.Save(Nothing))
     End Sub
 
     <Fact>

@@ -56,14 +56,18 @@ Public Class NavigationTests
     <Fact>
     Public Sub DraggingPansTheMap()
         Dim map As MapControl = PolygonMap()
-        map.MouseAction = MapControl.MouseActions.Pan
-        Dim before As Extent = map.MapDisplay.DisplayExtent
-        ' Dragging the map to the right shows what lies to its left.
-        DragWithMouse(map, New System.Drawing.Point(100, 100), 100)
-        Dim e As Extent = map.MapDisplay.DisplayExtent
-        Assert.True(e.XMin < before.XMin - 10 * map.MapScale)
-        Assert.Equal(before.XMax - before.XMin, e.XMax - e.XMin, 6)
-        Assert.InRange(e.YMin, before.YMin - map.MapScale, before.YMin + map.MapScale)
+        ' A drag pans in Pan mode, and a Center press that moves turns into a pan.
+        For Each action In {MapControl.MouseActions.Pan, MapControl.MouseActions.Center}
+            map.MouseAction = action
+            Dim before As Extent = map.MapDisplay.DisplayExtent
+            ' Dragging the map to the right shows what lies to its left.
+            DragWithMouse(map, New System.Drawing.Point(100, 100), 100)
+            Dim e As Extent = map.MapDisplay.DisplayExtent
+            Assert.True(e.XMin < before.XMin - 10 * map.MapScale)
+            Assert.Equal(before.XMax - before.XMin, e.XMax - e.XMin, 6)
+            Assert.InRange(e.YMin, before.YMin - map.MapScale, before.YMin + map.MapScale)
+            Pump(300)
+        Next
     End Sub
 
     <Fact>

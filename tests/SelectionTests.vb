@@ -61,7 +61,6 @@ Public Class SelectionTests
         Assert.True(map.MapSelections.Clear())
         Assert.Equal(0, map.MapSelections.Count)
 
-        ' For Each comes last: it disposes the collection, which is its own enumerator.
         Dim found As Selections = map.MapSelections.SelectByPoint(New PointD(75, 25))
         Assert.Equal(1, found.Count)
         Dim ids As New List(Of String)
@@ -69,6 +68,9 @@ Public Class SelectionTests
             ids.Add(s.ObjectID)
         Next
         Assert.Equal({"2"}, ids)
+        ' The control's selections work on after a For Each.
+        Assert.True(map.MapSelections.SelectByID(0, "1"))
+        Assert.True(map.MapSelections.Clear())
     End Sub
 
     <Fact>
@@ -82,8 +84,8 @@ Public Class SelectionTests
             names.Add(f.Name)
         Next
         Assert.Equal({"polygons1", "polygons2"}, names)
-        ' For Each disposed the features, which are their own enumerator: a new wrapper reads on.
-        Dim second As VectorLayer.Feature = CType(map.MapLayers(0).Geography, VectorLayer).VectorFeatures(1)
+        Assert.Equal(2, features.Count)
+        Dim second As VectorLayer.Feature = features(1)
         Assert.Equal(VectorLayer.FeatureTypes.Polygon, second.Type)
         Assert.Equal(New Extent(50, 0, 100, 50), second.Extent)
         Assert.Equal({0}, second.Parts)

@@ -160,10 +160,8 @@ Partial Public NotInheritable Class Selections
     ' Implementieren der IEnumerable-Schnittstelle
     '-----------------------------------------------------------------------------
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        ' The collection is its own enumerator, and GetEnumerator does not reset it. A second For
-        ' Each starts where the last one ended and yields nothing unless Reset is called, and
-        ' nested loops share one cursor.
-        Return Me
+        ' Each For Each gets its own cursor over the same map, and disposes only that.
+        Return New Selections(myControl)
     End Function
 
     '-----------------------------------------------------------------------------

@@ -93,7 +93,7 @@ Public NotInheritable Class VectorLayer : Implements IDisposable
       End Get
     End Property
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-      Return Me
+      Return New Features(myParent)
     End Function
     Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
       myEnum += 1
