@@ -1498,6 +1498,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             End If
         Catch ex As Exception
             RaiseEvent WMSLoaded(Me, Nothing)
+            MouseAction = myMouseAction
             ' After a failure WMSLoaded is still raised. The exception is forwarded only as a
             ' MapException event, and is dropped when AllowExceptions is True.
             If Not myExceptions Then RaiseMapException(Me, ex)
@@ -1532,6 +1533,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             If LegendWidth = 0 Or LegendHeight = 0 Then Return False
             Legend.Image = New Bitmap(LegendWidth - 1, LegendHeight - 1)
             Com.Legends.Item(1).BorderStyle = 0
+            Com.Legends.Item(1).BackColor = ColorTranslator.ToOle(Legend.BackColor)
             gr = Graphics.FromImage(Legend.Image)
             LegendDC = gr.GetHdc
             lgd.DrawLegend(LegendDC.ToInt64, 0, 0)

@@ -143,8 +143,16 @@ Namespace DraberioMapLibrary3
             Return r
         End Function
 
+        ''' <summary>
+        ''' "Limit(j-1) - Limit(j)". Equal limits mark an open first or last class: its open end is
+        ''' then MinValue or MaxValue, as Classify labels it.
+        ''' </summary>
         Public Function GetDefaultLabel(ByVal Index As Integer) As String
-            Return Limit(Index - 1).ToString(ValueFormat) & " - " & Limit(Index).ToString(ValueFormat)
+            Dim a As Double = Limit(Index - 1), b As Double = Limit(Index)
+            Dim descending As Boolean = Limit(NrOfClasses - 1) < Limit(1)
+            If a = b AndAlso Index = 1 Then a = If(descending, MaxValue, MinValue)
+            If a = b AndAlso Index = NrOfClasses Then b = If(descending, MinValue, MaxValue)
+            Return a.ToString(ValueFormat) & " - " & b.ToString(ValueFormat)
         End Function
 
         ''' <summary>The 1-based class of a value, 0 when it falls in none.</summary>

@@ -45,7 +45,8 @@ Namespace DraberioGrid3
 
     Public Class CIsoline
         Public Enabled As Boolean
-        Public Line As New CLine
+        ''' <summary>Isoline sizes are positive pixels.</summary>
+        Public Line As New CLine With {.Width = 1}
         Public LineUseRangeColor As Boolean
         Public LabelVisible As Boolean
         Public LabelAllLines As Boolean

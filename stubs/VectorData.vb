@@ -23,7 +23,17 @@ Namespace DraberioMap3
         Private myTime As Integer
         Public ReadOnly Property Properties As New CDataProperties
         Public Property Visible As Boolean
+        Private myDataType As mplDataType
+        ''' <summary>Setting the thematic data type shows the data, as LoadData does.</summary>
         Public Property DataType As mplDataType
+            Get
+                Return myDataType
+            End Get
+            Set(ByVal value As mplDataType)
+                myDataType = value
+                If value = mplDataType.MVDT_DATATHEMATIC Then Visible = True
+            End Set
+        End Property
         ''' <summary>The file the data was read from, kept in map files.</summary>
         Friend DataFile As String
 

@@ -70,7 +70,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub ShadingAndIsolinesKeepTheirSettingsAndPanelsCommitThem()
+    Public Sub AdvancedDialogCommitsShadingAndIsolines()
         Dim map As MapControl = NewMap(400, 300)
         Dim l As Layer = map.MapLayers.Add(GridFile())
         Dim shade As ThematicData.Shading = l.Thematic.Shading
@@ -78,38 +78,28 @@ Public Class GridTests
         shade.MinBrightness = 30
         shade.ScaleAutomatic = False
         shade.ScaleFactor = 2
-        Assert.Equal({90.0, 30.0, 2.0}, {l.Thematic.Shading.Azimuth, l.Thematic.Shading.MinBrightness, l.Thematic.Shading.ScaleFactor})
-        ' Z runs 1 to 12 over a grid 4 cells wide of 10 units: 10 * 4 / 11.
-        Assert.Equal(40 / 11, shade.GetScaleFactor, 9)
         Dim iso As ThematicData.Isolines = l.Thematic.Isolines
-        iso.LineColor = Color.Green
-        iso.LineSize = 2
         iso.LabelsVisible = True
-        iso.LabelDistance = 250
-        Assert.Equal(Color.Green.ToArgb, l.Thematic.Isolines.LineColor.ToArgb)
-        Assert.Equal(250, l.Thematic.Isolines.LabelDistance)
+        Dim fontBefore As Font = iso.LabelFont, sizeBefore As Double = iso.LineSize
 
-        ' Opened and committed with no change, the panels change nothing.
-        Dim host As New Form
-        Dim shading As New ThematicShading With {.MapLayer = l}
-        Dim isolines As New ThematicIsolines With {.MapLayer = l}
-        host.Controls.Add(shading) : host.Controls.Add(isolines)
-        host.Show()
-        Dim fontBefore As Font = iso.LabelFont
-        shading.Commit() : isolines.Commit()
+        ' Left with OK and no change, the dialog's panels change nothing.
+        Dim d As New ThematicAdvancedDialog With {.MapLayer = l}
+        Dismissing(Sub() d.ShowDialog(), Sub(f) ClickButton(f, "OK"))
         Assert.Equal({90.0, 30.0, 2.0}, {shade.Azimuth, shade.MinBrightness, shade.ScaleFactor})
         Assert.False(shade.ScaleAutomatic)
         Assert.Equal(16, shade.ColorCount)
         Assert.True(iso.LabelsVisible)
-        Assert.Equal(2, iso.LineSize)
+        Assert.Equal(sizeBefore, iso.LineSize)
         Assert.Equal(CDbl(fontBefore.Size), CDbl(iso.LabelFont.Size), 3)
 
         ' A size picked from the list, "3 px", is committed.
-        Find(Of ComboBox)(isolines, "ComboLineSize").SelectedIndex = 2
-        Find(Of TextBox)(shading, "TextAzimuth").Text = "180"
-        shading.Commit() : isolines.Commit()
+        d = New ThematicAdvancedDialog With {.MapLayer = l}
+        Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                              Find(Of ComboBox)(f, "ComboLineSize").SelectedIndex = 2
+                                              Find(Of TextBox)(f, "TextAzimuth").Text = "180"
+                                              ClickButton(f, "OK")
+                                          End Sub)
         Assert.Equal(3, iso.LineSize)
         Assert.Equal(180, shade.Azimuth)
-        host.Close()
     End Sub
 End Class

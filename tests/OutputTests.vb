@@ -97,6 +97,8 @@ Public Class OutputTests
             Pump(50)
         Loop
         Assert.Equal(2, loaded)
+        Pump(200)
+        Assert.Equal(Cursors.Hand, map.Cursor)
     End Sub
 End Class
 

@@ -41,10 +41,20 @@ Public Class OverlayTests
         map.MapScaleBar.Enabled = True
         map.MapTitle.Text = "Title"
         map.MapTitle.Enabled = True
+        map.MapUnits = Units.Meters
         map.Redraw()
         Assert.True(map.MapScaleBar.Visible)
         Assert.True(map.MapTitle.Visible)
-        Assert.True(HasColor(CType(map.MapScaleBar.Image, Bitmap), Color.Black))
+        Dim bar = Function() CType(map.MapScaleBar.Image, Bitmap)
+        Assert.True(HasColor(bar(), Color.Black))
+        ' The bar follows the map units: in kilometres its labels change, in degrees it has no scale to draw.
+        Dim meters As New Bitmap(bar())
+        map.MapUnits = Units.Kilometers
+        map.MapScaleBar.Redraw()
+        Assert.True(Enumerable.Range(0, meters.Width).Any(Function(x) Enumerable.Range(0, meters.Height).Any(Function(y) meters.GetPixel(x, y) <> bar().GetPixel(x, y))))
+        map.MapUnits = Units.Degrees
+        map.MapScaleBar.Redraw()
+        Assert.False(HasColor(bar(), Color.Black))
 
         map.MapTitle.Location = New Point(380, 290)
         map.FindForm.ClientSize = New Size(300, 200)
@@ -67,15 +77,22 @@ Public Class OverlayTests
                                               Dim list As ListView = Find(Of ListView)(f, "ListAnno")
                                               list.Items(0).Checked = True
                                               list.Items(2).Checked = True
-                                              Find(Of TextBox)(f, "TextTitle").Text = "My map"
+                                              Find(Of TextBox)(f, "TextTitle").Text = "My map of the whole world"
+                                              Find(Of ComboBox)(f, "ComboFontSize").Text = "16"
+                                              list.Items(2).Selected = True
+                                              Find(Of Control)(f, "ColorBack").BackColor = Color.Lime
                                               Find(Of Control)(f, "ColorMap").BackColor = Color.Yellow
                                               ClickButton(f, "OK")
                                           End Sub)
-        Assert.Equal("My map", map.MapTitle.Text)
+        Assert.Equal("My map of the whole world", map.MapTitle.Text)
+        ' The title sizes itself to its text.
+        Assert.Equal(16, map.MapTitle.Font.Size)
+        Assert.Equal(map.MapTitle.PreferredSize, map.MapTitle.Size)
         Assert.True(map.MapTitle.Enabled)
         Assert.True(map.MapLegend.Enabled)
         Assert.False(map.MapScaleBar.Enabled)
         map.Redraw()
         Assert.Equal(Color.Yellow.ToArgb, CanvasImage(map).GetPixel(1, 1).ToArgb)
+        Assert.True(HasColor(CType(map.MapLegend.Image, Bitmap), Color.Lime))
     End Sub
 End Class

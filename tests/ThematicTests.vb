@@ -32,10 +32,18 @@ Public Class ThematicTests
         map.Redraw()
         Assert.Equal(Color.White.ToArgb, PixelAt(map, 75, 25).ToArgb)
 
-        ' Values set directly, by ID.
-        Assert.True(l.Thematic.SetData({"2", "1"}, {5.0, 50.0}))
-        Assert.Equal(50, l.Thematic.Data.Maximum)
-        Assert.Equal({"2", "1"}, l.Thematic.Data.Index)
+        ' Values set directly, by ID, on a layer without data are drawn by class too.
+        Dim bare As MapControl = NewMap(400, 300)
+        With bare.MapLayers.Add(Polygons()).Thematic
+            Assert.True(.SetData({"2", "1"}, {5.0, 50.0}))
+            Assert.Equal(50, .Data.Maximum)
+            Assert.Equal({"2", "1"}, .Data.Index)
+            .Classify(0, 60, 2)
+            .ColorRamp(Color.Red, Color.Blue)
+        End With
+        bare.Redraw()
+        Assert.Equal(Color.Blue.ToArgb, PixelAt(bare, 25, 25).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, PixelAt(bare, 75, 25).ToArgb)
     End Sub
 
     <Fact>
@@ -84,6 +92,10 @@ Public Class ThematicTests
             .FormatString = "0"
             .FormatLabels()
             Assert.Equal("30 - 60", .DataRanges(1).Label)
+            ' Reordered, the open outer classes keep their ends.
+            .DataRangeOrder = SortOrder.Descending
+            Assert.Equal({"90 - 60", "60 - 30", "30 - 0"}, .DataRanges.Select(Function(r) r.Label))
+            .DataRangeOrder = SortOrder.Ascending
 
             ' The legend of the second, current parameter is saved under its name and read back.
             .Data.Parameter = 2

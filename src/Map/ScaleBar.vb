@@ -200,7 +200,8 @@ Public NotInheritable Class ScaleBar
                 g = Graphics.FromImage(Me.Image)
                 g.Clear(Me.BackColor)
                 g.TextRenderingHint = myTRH
-                Me.DrawScalebar(myControl.MapScale, g, Me.ClientRectangle)
+                ' DrawScalebar takes the scale number: metres per pixel times the dots per metre.
+                Me.DrawScalebar(myControl.MapScale * myControl.MapUnitsMeter * 39.3700787 * (g.DpiX + g.DpiY) / 2, g, Me.ClientRectangle)
                 g.Dispose()
             End If
         Catch

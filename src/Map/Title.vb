@@ -28,6 +28,7 @@ Namespace Map
                 ' Tag holds "drag" while a drag started here is in progress. OnDragDrop clears it.
                 Me.Tag = ""
                 Me.Text = ""
+                Me.AutoSize = True
             Catch ex As Exception
                 If myControl IsNot Nothing Then myControl.RaiseMapException(Me, ex)
             End Try
