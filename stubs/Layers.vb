@@ -54,9 +54,11 @@ Namespace DraberioMap3
             End Get
         End Property
 
-        ''' <summary>Keeps a copy of the layer's settings for Restore.</summary>
+        ''' <summary>Keeps a copy of the layer's settings for Restore, a vector layer's labels included.</summary>
         Public Sub Store() Implements ILayer.Store
-            myStore = {Name, Visible, Selectable, InLegend, ZoomRange.Min, ZoomRange.Max, Line.Color, Line.Width, Line.Style, Fill.Color, Fill.Style, Symbol.Style, Symbol.Size, Symbol.Character, Symbol.Tag}
+            myStore = {Name, Visible, Selectable, InLegend, ZoomRange.Min, ZoomRange.Max, Line.Color, Line.Width, Line.Style, Fill.Color, Fill.Style, Symbol.Style, Symbol.Size, Symbol.Character, Symbol.Tag, CFont.Copy(Symbol.Font), Nothing}
+            Dim l As ILabel = TryCast(Me, ILabel)
+            If l IsNot Nothing Then myStore(16) = New Object() {l.Style, l.Tag, l.ScaleLabel, CFont.Copy(l.Font), l.Border.Style, l.Border.Fill.Color, l.Border.Fill.Style, l.Border.Line.Color, l.Border.Line.Width, l.Border.Line.Style}
         End Sub
 
         Public Sub Restore() Implements ILayer.Restore
@@ -66,6 +68,12 @@ Namespace DraberioMap3
             Line.Color = myStore(6) : Line.Width = myStore(7) : Line.Style = myStore(8)
             Fill.Color = myStore(9) : Fill.Style = myStore(10)
             Symbol.Style = myStore(11) : Symbol.Size = myStore(12) : Symbol.Character = myStore(13) : Symbol.Tag = myStore(14)
+            CFont.Copy(myStore(15), Symbol.Font)
+            Dim l As ILabel = TryCast(Me, ILabel), s As Object() = myStore(16)
+            If l Is Nothing Then Return
+            l.Style = s(0) : l.Tag = s(1) : l.ScaleLabel = s(2) : CFont.Copy(s(3), l.Font)
+            l.Border.Style = s(4) : l.Border.Fill.Color = s(5) : l.Border.Fill.Style = s(6)
+            l.Border.Line.Color = s(7) : l.Border.Line.Width = s(8) : l.Border.Line.Style = s(9)
         End Sub
 
         Public Sub RemoveStore() Implements ILayer.RemoveStore

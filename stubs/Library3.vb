@@ -42,6 +42,15 @@ Namespace DraberioMapLibrary3
         Public Property AngleBaseLine As Double Implements IFont.AngleBaseLine
         Public Property AngleCharacters As Double Implements IFont.AngleCharacters
 
+        ''' <summary>Copies every setting of a font into another (a new one when none is given) and returns it.</summary>
+        Friend Shared Function Copy(ByVal From As IFont, Optional ByVal Into As IFont = Nothing) As IFont
+            If Into Is Nothing Then Into = New CFont
+            Into.Name = From.Name : Into.Size = From.Size : Into.Bold = From.Bold : Into.Italic = From.Italic
+            Into.Underline = From.Underline : Into.StrikeThru = From.StrikeThru : Into.Color = From.Color
+            Into.AngleBaseLine = From.AngleBaseLine : Into.AngleCharacters = From.AngleCharacters
+            Return Into
+        End Function
+
         ''' <summary>The GDI+ font this describes, its size in points.</summary>
         Friend Function ToFont() As Font
             Dim style As FontStyle = FontStyle.Regular
@@ -102,7 +111,8 @@ Namespace DraberioMapLibrary3
         Implements _ISymbol
         Public Property Style As mplSymbolStyle = mplSymbolStyle.mplPointCircle Implements _ISymbol.Style
         Public Property Character As Short = 65 Implements _ISymbol.Character
-        Public ReadOnly Property Font As IFont = New CFont Implements _ISymbol.Font
+        ''' <summary>7.5 pt: a whole 10 px at 96 dpi.</summary>
+        Public ReadOnly Property Font As IFont = New CFont With {.Size = 7.5} Implements _ISymbol.Font
         Public Property Tag As String Implements _ISymbol.Tag
         Public Property Size As Double = -6 Implements _ISymbol.Size
     End Class

@@ -69,7 +69,8 @@ Namespace DraberioMap3
         Implements ILabel, IDataSet
         Public ReadOnly Property Vectors As New CVectors
         Public ReadOnly Property Data As CVectorData
-        Public ReadOnly Property Font As IFont = New CFont Implements ILabel.Font
+        ''' <summary>7.5 pt: a whole 10 px at 96 dpi.</summary>
+        Public ReadOnly Property Font As IFont = New CFont With {.Size = 7.5} Implements ILabel.Font
         Public Property Tag As String Implements ILabel.Tag
         Public Property ScaleLabel As Boolean Implements ILabel.ScaleLabel
         Public Property Style As mplLabelStyle Implements ILabel.Style

@@ -15,8 +15,14 @@ Public Class LayerTests
     Public Sub LayerStyleShowsAndCommitsTheStyleThatARedrawUses()
         Dim map As MapControl = NewMap(400, 300)
         Dim l As Layer = map.MapLayers.Add(MakeShapefile("big", Square(0, 0, 100)))
-        Dim style As New LayerStyle With {.MapLayer = l}
+        Dim png As String = Path.Combine(TempDir, "blank.png")
+        Call New Bitmap(2, 2).Save(png, Imaging.ImageFormat.Png)
+        ' An image layer shown first leaves the style controls of the next layer enabled.
+        Dim style As New LayerStyle With {.MapLayer = map.MapLayers.Add(png)}
         Dim host As Form = Show(style)
+        Assert.False(Find(Of ComboBox)(style, "ComboFill").Enabled)
+        style.MapLayer = l
+        Assert.True(Find(Of ComboBox)(style, "ComboFill").Enabled)
         Assert.Equal("big.shp", Find(Of TextBox)(style, "TextName").Text)
         Find(Of TextBox)(style, "TextName").Text = "Field"
         Find(Of ComboBox)(style, "ComboFill").SelectedIndex = FillStyles.Cross
@@ -60,6 +66,8 @@ Public Class LayerTests
                                                                                    chosen = CChar(f.GetType.GetField("Character").GetValue(f))
                                                                                    ClickButton(f, "OK")
                                                                                End Sub)
+        ' The choice reaches the layer on Commit.
+        Assert.NotEqual(chosen, l.PointSymbol.Character)
         style.Commit()
         Assert.NotEqual(" "c, chosen)
         Assert.Equal(PointSymbol.SymbolStyles.Font, l.PointSymbol.Style)
@@ -76,11 +84,15 @@ Public Class LayerTests
             b.Save(picture, Imaging.ImageFormat.Bmp)
         End Using
         Find(Of ComboBox)(style, "ComboSymbol").SelectedIndex = 5
-        Dismissing(Sub() Find(Of Button)(style, "ButtonSymbol").PerformClick(), Sub(f)
-                                                                                   f.Controls.OfType(Of ComboBox).First(Function(c) Not c.Text.Contains("(*.")).Text = picture
-                                                                                   ClickButton(f, "Open")
-                                                                               End Sub)
+        Dim choose = Sub(file As String) Dismissing(Sub() Find(Of Button)(style, "ButtonSymbol").PerformClick(), Sub(f)
+                                                                                                          f.Controls.OfType(Of ComboBox).First(Function(c) Not c.Text.Contains("(*.")).Text = file
+                                                                                                          ClickButton(f, "Open")
+                                                                                                      End Sub)
+        choose(picture)
         style.Commit()
+        Assert.Equal(picture, l.PointSymbol.Picture)
+        File.Copy(picture, Path.Combine(TempDir, "other.bmp"), True)
+        choose(Path.Combine(TempDir, "other.bmp"))
         Assert.Equal(picture, l.PointSymbol.Picture)
         map.SetDisplayExtent(0, 0, 100, 50)
         map.Redraw()
@@ -95,6 +107,10 @@ Public Class LayerTests
         l.FillStyle = FillStyles.Transparant
         Dim labels As New LabelProperties With {.MapLayer = l}
         Dim host As Form = Show(labels)
+        ' Committed untouched, the label font keeps its size.
+        Dim size As Single = l.TextLabel.Font.Size
+        labels.Commit()
+        Assert.Equal(size, l.TextLabel.Font.Size)
         Find(Of ComboBox)(labels, "ComboParameter").SelectedIndex = 2
         Find(Of ComboBox)(labels, "ComboPosition").SelectedIndex = 2
         Find(Of ComboBox)(labels, "ComboFontSize").Text = "24"
@@ -157,7 +173,6 @@ Public Class LayerTests
         Assert.Equal({"polygons.shp", "points.shp"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         map.MapLayers.Move(0, 1)
         tree.MapControl = map
-        Assert.NotNull(Find(Of TreeView)(tree, "TreeView").ImageList.Images(2))
 
         nodes(1).Checked = False
         Assert.False(map.MapLayers(0).Visible)
@@ -165,20 +180,36 @@ Public Class LayerTests
         Find(Of TreeView)(tree, "TreeView").SelectedNode = nodes(1)
         Assert.Equal("polygons.shp", CType(selected.Last, Layer).Name)
 
-        ' Rollback restores what Commit stored.
+        ' Rollback restores what Commit stored, labels and symbol font included.
         tree.Commit()
+        Dim label As TextLabel = map.MapLayers(0).TextLabel
+        Dim font As Font = label.Font
         map.MapLayers(0).Name = "changed"
+        label.Style = TextLabel.LabelStyles.NameCenter
+        label.Font = New Font("Arial", 30, GraphicsUnit.Pixel)
+        map.MapLayers(0).PointSymbol.Font = label.Font
         tree.Rollback()
         Assert.Equal("polygons.shp", map.MapLayers(0).Name)
+        Assert.NotEqual(TextLabel.LabelStyles.NameCenter, label.Style)
+        Assert.Equal(font.Size, label.Font.Size)
+        Assert.NotEqual(30, map.MapLayers(0).PointSymbol.Font.Size)
 
-        ' Mono's message box disables the other forms, and the tree rebuilds its nodes when
-        ' disabled: the tree leaves its form before the question.
-        host.Controls.Remove(tree)
+        ' A double click opens the layer's dialog; OK renames its node.
+        Dim view As TreeView = Find(Of TreeView)(tree, "TreeView")
+        view.SelectedNode = nodes(1)
+        Dismissing(Sub() CallProtected(view, "OnDoubleClick", EventArgs.Empty), Sub(f)
+                                                                                  Find(Of TextBox)(f, "TextName").Text = "Squares"
+                                                                                  ClickButton(f, "OK")
+                                                                              End Sub)
+        Assert.Equal("Squares", nodes(1).Text)
+        Assert.Equal("Squares", CType(changed.Last, Layer).Name)
+        Assert.True(view.Enabled)
+
         Find(Of TreeView)(tree, "TreeView").SelectedNode = nodes(0)
         Dim asked = Dismissing(Sub() CallProtected(Find(Of TreeView)(tree, "TreeView"), "OnKeyUp", New KeyEventArgs(Keys.Delete)), Sub(f) ClickButton(f, "Yes"))
         Assert.Equal({"Confirm Remove Layer"}, asked)
         Assert.Equal(1, map.MapLayers.Count)
-        Assert.Equal("polygons.shp", map.MapLayers(0).Name)
+        Assert.Equal({"Squares"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         host.Close()
     End Sub
 

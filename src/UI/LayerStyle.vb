@@ -103,6 +103,10 @@ Namespace UI
                 CheckInLegend.Checked = .LegendVisible
 
                 If (.LayerType <> Map.LayerTypes.Image) Then
+                    ' Enabled again after an image layer disabled them.
+                    For Each c As Control In New Control() {CheckSelectable, ComboFill, ComboLine, ComboLineSize, ComboSymbol, ComboSymbolSize, ColorLine, ColorFill, GroupBox2, GroupBox3, GroupBox4}
+                        c.Enabled = True
+                    Next
 
                     ComboLine.SelectedIndex = .LineStyle
                     ColorLine.BackColor = .LineColor
@@ -132,6 +136,9 @@ Namespace UI
                             End Select
                     End Select
                     If ComboSymbol.SelectedIndex = -1 Then ComboSymbol.SelectedIndex = 6
+                    mySymbol.Font = .PointSymbol.Font
+                    mySymbol.Character = .PointSymbol.Character
+                    ButtonSymbol.Tag = .PointSymbol.Picture
 
                     If .PointSymbol.Size >= 0 Then
                         ComboSymbolSize.Text = (.PointSymbol.Size).ToString
@@ -216,6 +223,10 @@ Namespace UI
             End If
             If Me.ComboSymbol.SelectedIndex = 6 Then _
             l.PointSymbol.Style = Map.PointSymbol.SymbolStyles.Invisible
+            ' The font, character and picture chosen with ButtonSymbol.
+            l.PointSymbol.Font = mySymbol.Font
+            l.PointSymbol.Character = mySymbol.Character
+            If ButtonSymbol.Tag IsNot Nothing Then l.PointSymbol.Picture = CStr(ButtonSymbol.Tag)
 
             s = Me.ComboSymbolSize.Text.Trim.ToUpper
             If s.IndexOf("PX") > 0 Then
@@ -268,18 +279,19 @@ Namespace UI
             Select Case Me.ComboSymbol.SelectedIndex
                 Case 4
                     Dim d As New TrueTypeDialog
-                    d.FontName = myLayer.PointSymbol.Font.Name
-                    d.Character = myLayer.PointSymbol.Character
+                    d.FontName = mySymbol.Font.Name
+                    d.Character = mySymbol.Character
                     If d.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-                        myLayer.PointSymbol.Font = New Font(d.FontName, myLayer.PointSymbol.Font.Size, GraphicsUnit.Pixel)
-                        myLayer.PointSymbol.Character = d.Character
+                        ' Kept in mySymbol until GetControls writes it to the layer.
+                        mySymbol.Font = New Font(d.FontName, mySymbol.Font.Size, GraphicsUnit.Pixel)
+                        mySymbol.Character = d.Character
                     End If
                 Case 5
                     Dim d As OpenFileDialog = New OpenFileDialog
                     d.FileName = myLayer.PointSymbol.Picture
                     d.Filter = "Image Files (*.wmf, *.gif, *.bmp, *.jpg, *.jpeg)|*.wmf;*.gif;*.bmp;*.jpg;*.jpeg"
                     d.Title = "Select an image file"
-                    If d.ShowDialog = DialogResult.OK Then myLayer.PointSymbol.Picture = d.FileName
+                    If d.ShowDialog = DialogResult.OK Then ButtonSymbol.Tag = d.FileName
                     d.Dispose()
             End Select
             If Me.Enabled Then Call UpdateTree()

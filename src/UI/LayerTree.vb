@@ -27,6 +27,7 @@ Partial Public NotInheritable Class LayerTree
 
     Private WithEvents myMapControl As MapControl
     Private myLayers As Draberio.MapControl.Map.Layers
+    Private myEnabledChanging As Boolean
 
     <Browsable(False)> _
     Public Property MapLayers() As Draberio.MapControl.Map.Layers
@@ -92,8 +93,18 @@ Partial Public NotInheritable Class LayerTree
     End Sub
 
     Public Overrides Sub Refresh()
-        SetControls()
+        If Not myEnabledChanging Then SetControls()
         MyBase.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Mono refreshes a control whose enabled state changes, as when a modal dialog disables the
+    ''' form; that refresh does not rebuild the tree.
+    ''' </summary>
+    Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
+        myEnabledChanging = True
+        MyBase.OnEnabledChanged(e)
+        myEnabledChanging = False
     End Sub
 
     <Browsable(False)> Property SelectedIndex() As Integer
