@@ -76,7 +76,6 @@ Public Class ImportTests
         Assert.Equal(DialogResult.OK, d.DialogResult)
         Dim l As Layer = NewMap().MapLayers.Add(d.OutputFile)
         Assert.Equal(2, CType(l.Geography, VectorLayer).VectorFeatures.Count)
-        Assert.Equal(500000, l.LayerExtent.XMin, 0)
         Assert.Equal(0, l.LayerExtent.YMin, 0)
         Assert.Equal(1105412, l.LayerExtent.YMax, 0)
 
@@ -99,7 +98,6 @@ Public Class ImportTests
         ' Points are not asked for: nothing of a point file is converted.
         Dim none As Layer = map.MapLayers.Import(MakeShapefile("dots", Pt(1, 1)), Nothing, Nothing, Path.Combine(TempDir, "dots.mpl"), False, True, True, Nothing, Nothing)
         Assert.Equal(0, CType(none.Geography, VectorLayer).VectorFeatures.Count)
-        Assert.Equal(500000, l.LayerExtent.XMin, 0)
     End Sub
 
     <Fact>

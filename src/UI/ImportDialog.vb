@@ -79,36 +79,42 @@ Public Class ImportDialog
     Private Sub RadioAutoRange_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioAutoRange.CheckedChanged
         If RadioAutoRange.Checked Then
             TextXmin.Enabled = False
+            ' Mono validates disabled boxes too, and an empty one would keep the dialog open.
+            TextXmin.CausesValidation = False
             TextXmin.Text = ""
             TextXmin.BackColor = Me.BackColor
             TextYmin.Enabled = False
+            TextYmin.CausesValidation = False
             TextYmin.Text = ""
             TextYmin.BackColor = Me.BackColor
             TextXmax.Enabled = False
+            TextXmax.CausesValidation = False
             TextXmax.Text = ""
             TextXmax.BackColor = Me.BackColor
             TextYmax.Enabled = False
+            TextYmax.CausesValidation = False
             TextYmax.Text = ""
             TextYmax.BackColor = Me.BackColor
-            ' Mono validates disabled boxes too, and an empty one would keep the dialog open.
-            For Each t As TextBox In {TextXmin, TextYmin, TextXmax, TextYmax} : t.CausesValidation = t.Enabled : Next
         End If
     End Sub
 
     Private Sub RadioSetRange_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioSetRange.CheckedChanged
         TextXmin.Enabled = RadioSetRange.Checked
+        TextXmin.CausesValidation = RadioSetRange.Checked
         TextXmin.Text = ""
         TextXmin.BackColor = ComboUnits.BackColor
         TextYmin.Enabled = RadioSetRange.Checked
+        TextYmin.CausesValidation = RadioSetRange.Checked
         TextYmin.Text = ""
         TextYmin.BackColor = ComboUnits.BackColor
         TextXmax.Enabled = RadioSetRange.Checked
+        TextXmax.CausesValidation = RadioSetRange.Checked
         TextXmax.Text = ""
         TextXmax.BackColor = ComboUnits.BackColor
         TextYmax.Enabled = RadioSetRange.Checked
+        TextYmax.CausesValidation = RadioSetRange.Checked
         TextYmax.Text = ""
         TextYmax.BackColor = ComboUnits.BackColor
-        For Each t As TextBox In {TextXmin, TextYmin, TextXmax, TextYmax} : t.CausesValidation = t.Enabled : Next
     End Sub
 
     ''' <summary>
@@ -117,13 +123,9 @@ Public Class ImportDialog
     ''' </summary>
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim range As CExtent = Nothing
+        ' The range boxes' Validating handlers check the numbers.
         If RadioSetRange.Checked Then
-            Dim x1, y1, x2, y2 As Double
-            If Not (Double.TryParse(TextXmin.Text, x1) And Double.TryParse(TextYmin.Text, y1) And Double.TryParse(TextXmax.Text, x2) And Double.TryParse(TextYmax.Text, y2)) OrElse x1 >= x2 OrElse y1 >= y2 Then
-                MessageBox.Show("Please enter a valid coordinate range.", "Import")
-                Exit Sub
-            End If
-            range = New CExtent With {.xMin = x1, .yMin = y1, .xMax = x2, .yMax = y2}
+            range = New CExtent(Double.Parse(TextXmin.Text), Double.Parse(TextYmin.Text), Double.Parse(TextXmax.Text), Double.Parse(TextYmax.Text))
         End If
         ' Load removed the status tab; ImportStatus shows the progress on it.
         If Not Me.TabControl.TabPages.Contains(TabStatus) Then Me.TabControl.TabPages.Add(TabStatus)

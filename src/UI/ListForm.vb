@@ -20,9 +20,5 @@ Namespace UI
             Me.StartPosition = FormStartPosition.CenterParent
             Me.ClientSize = New Size(240, 200)
         End Sub
-
-        Private Sub ListBox_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox.DoubleClick
-            Me.DialogResult = DialogResult.OK
-        End Sub
     End Class
 End Namespace
