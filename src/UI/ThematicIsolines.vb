@@ -152,21 +152,14 @@ Partial Public NotInheritable Class ThematicIsolines
     End Sub
 #End Region
 #Region "Handles"
-    Private Sub ColorLine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorLine.Click
+    ''' <summary>Either colour swatch opens a colour dialog on its own colour.</summary>
+    Private Sub Color_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorLine.Click, ColorFont.Click
+        Dim swatch As Control = CType(sender, Control)
         Dim cdialog As New ColorDialog
-        cdialog.Color = ColorLine.BackColor
+        cdialog.Color = swatch.BackColor
         cdialog.CustomColors = New Integer() {ColorTranslator.ToWin32(cdialog.Color)}
         If cdialog.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            ColorLine.BackColor = cdialog.Color
-        End If
-        cdialog.Dispose()
-    End Sub
-    Private Sub ColorFont_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorFont.Click
-        Dim cdialog As New ColorDialog
-        cdialog.Color = ColorFont.BackColor
-        cdialog.CustomColors = New Integer() {ColorTranslator.ToWin32(cdialog.Color)}
-        If cdialog.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            ColorFont.BackColor = cdialog.Color
+            swatch.BackColor = cdialog.Color
         End If
         cdialog.Dispose()
     End Sub
