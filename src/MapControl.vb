@@ -716,7 +716,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
         If MapFile Is Nothing Then MapFile = Me.myMapFile
         If MapFile.Length = 0 Then MapFile = Me.myMapFile
         Path = IO.Path.GetDirectoryName(MapFile)
-        If Not IO.Directory.Exists(Path) Then IO.Directory.CreateDirectory(Path)
+        If Path <> "" AndAlso Not IO.Directory.Exists(Path) Then IO.Directory.CreateDirectory(Path)
         Me.myMapFile = MapFile
 
         If Me.myLegend IsNot Nothing Then
@@ -948,7 +948,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                 Return False
             End If
             StartLayer = Math.Max(0, StartLayer)
-            EndLayer = Math.Min(Me.MapLayers.Count, EndLayer)
+            EndLayer = Math.Min(Me.MapLayers.Count - 1, EndLayer)
 
             myCanvas.Location = New Point(0, 0)
             ' A canvas of the wrong size cannot take a partial draw, so a full Redraw is done
@@ -1467,6 +1467,8 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
     End Sub
     ' WMS CallBack
     Private Sub WMSCallBack(ByVal ar As System.IAsyncResult)
+        ' The response arrives on a pool thread; the canvas and events are handled on the UI thread.
+        If Me.InvokeRequired Then Me.BeginInvoke(New AsyncCallback(AddressOf WMSCallBack), ar) : Return
         Dim url As String = ""
         Try
             If ar.IsCompleted Then

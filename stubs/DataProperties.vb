@@ -80,14 +80,13 @@ Namespace DraberioMapLibrary3
             End Set
         End Property
 
-        ''' <summary>The class width under STEPFROMMIN; setting it lays the limits out again.</summary>
+        ''' <summary>The class width under STEPFROMMIN; Reclassify lays the limits out by it.</summary>
         Public Property StepValue() As Double
             Get
                 Return myStep
             End Get
             Set(ByVal value As Double)
                 myStep = value
-                If ClassificationType = CLASS_TYPE.STEPFROMMIN Then Reclassify()
             End Set
         End Property
 

@@ -101,5 +101,10 @@ Public Class GridTests
                                           End Sub)
         Assert.Equal(3, iso.LineSize)
         Assert.Equal(180, shade.Azimuth)
+
+        ' With no layer, Suggest has nothing to suggest and leaves the cursor as it was.
+        Dim lone As New ThematicShading
+        CallProtected(Find(Of Button)(lone, "ButtonSuggest"), "OnClick", EventArgs.Empty)
+        Assert.Equal(Cursors.Default, lone.Cursor)
     End Sub
 End Class

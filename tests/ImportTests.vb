@@ -10,7 +10,7 @@ Public Class ImportTests
         Dim source As String = MakeShapefile("squares", Square(0, 0, 10), Square(20, 20, 10))
         Dim d As New ImportDialog With {.FileName = source}
         Dim progress As Integer = 0
-        Dim refused As Boolean
+        Dim refused, aloneRefused As Boolean
         Dismissing(Sub() d.ShowDialog(), Sub(f)
                                               If TypeOf f IsNot ImportDialog Then Return
                                               Find(Of ComboBox)(f, "ComboID").SelectedIndex = 3
@@ -18,6 +18,11 @@ Public Class ImportTests
                                               Find(Of RadioButton)(f, "RadioSetRange").Checked = True
                                               Dim xmin As TextBox = Find(Of TextBox)(f, "TextXmin")
                                               Assert.True(xmin.Enabled)
+                                              ' A minimum typed while the maximum is still empty passes.
+                                              xmin.Text = "5"
+                                              Dim alone As New ComponentModel.CancelEventArgs
+                                              CallProtected(xmin, "OnValidating", alone)
+                                              aloneRefused = alone.Cancel
                                               xmin.Text = "100" : Find(Of TextBox)(f, "TextXmax").Text = "50"
                                               Dim check As New ComponentModel.CancelEventArgs
                                               CallProtected(xmin, "OnValidating", check)
@@ -28,6 +33,7 @@ Public Class ImportTests
                                               progress = Find(Of ProgressBar)(f, "ProgressBar").Value
                                           End Sub)
         Assert.True(refused)
+        Assert.False(aloneRefused)
         Assert.Equal(DialogResult.OK, d.DialogResult)
         Assert.Equal(100, progress)
         Assert.Equal(Path.ChangeExtension(source, ".mpl"), d.OutputFile)
@@ -137,6 +143,27 @@ Public Class ImportTests
             Dim listed As New List(Of String)
             Dismissing(Sub() again.ShowDialog(), Sub(f) listed.AddRange(Find(Of ListBox)(f, "ListCoordSys").Items.Cast(Of String)))
             Assert.Contains("UTM 35 south", listed)
+        Finally
+            File.Delete(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProjectionDialogTakesTheDatumAndSpheroidASavedSystemGivesByTheirValues()
+        Dim saved As String = Path.Combine(Application.StartupPath, "Projections.xml")
+        File.WriteAllText(saved, "<ProjectionSettings><Datums><Datum datum=""WGS84"">WGS 84</Datum><Datum datum=""potsdam"" towgs84=""606,23,413"">Potsdam</Datum></Datums>" &
+                                 "<Spheroids><Spheroid ellps=""WGS84"">WGS 84</Spheroid><Spheroid ellps=""bessel"" a=""6377397.155"" rf=""299.1528128"">Bessel</Spheroid></Spheroids>" &
+                                 "<Projections><Projection proj=""longlat"">Geographic</Projection></Projections><CoordinateSystems>" &
+                                 "<CoordinateSystem id=""4326"" proj=""longlat"" datum=""WGS84"" ellps=""WGS84"">WGS 84</CoordinateSystem>" &
+                                 "<CoordinateSystem id=""4314"" proj=""longlat"" towgs84=""606,23,413"" a=""6377397.155"" rf=""299.1528128"">DHDN</CoordinateSystem>" &
+                                 "</CoordinateSystems></ProjectionSettings>")
+        Try
+            Dim d As New ProjectionDialog
+            Dismissing(Sub() d.ShowDialog(), Sub(f)
+                                                  Find(Of ListBox)(f, "ListCoordSys").SelectedIndex = 1
+                                                  ClickButton(f, "OK")
+                                              End Sub)
+            Assert.Equal("proj=longlat towgs84=606,23,413 a=6377397.155 rf=299.1528128", d.Projection)
         Finally
             File.Delete(saved)
         End Try

@@ -118,10 +118,26 @@ Public Class LayerTests
         Find(Of Control)(labels, "ColorFont").BackColor = Color.Red
         labels.Commit()
         Assert.Equal(TextLabel.LabelStyles.NameCenter, l.TextLabel.Style)
+        ' No position chosen: the first one is taken.
+        Find(Of ComboBox)(labels, "ComboPosition").SelectedIndex = -1
+        labels.Commit()
+        Assert.Equal(TextLabel.LabelStyles.NameAbove, l.TextLabel.Style)
         Assert.Equal(Color.Red.ToArgb, l.TextLabel.Color.ToArgb)
         Assert.True(l.TextLabel.Font.Bold)
         map.Redraw()
         Assert.True(HasColor(CanvasImage(map), Color.Red))
+        host.Close()
+
+        ' With data, the panel shows the label's own parameter, not the data's current one.
+        Dim table As String = Path.Combine(TempDir, "labels.txt")
+        File.WriteAllLines(table, {"ID;A;B", "1;1;3"})
+        l.Thematic.OpenData(table)
+        l.TextLabel.Parameter = 2
+        l.TextLabel.Style = TextLabel.LabelStyles.LabelCenter
+        Dim withData As New LabelProperties With {.MapLayer = l}
+        host = Show(withData)
+        withData.Commit()
+        Assert.Equal(2, l.TextLabel.Parameter)
         host.Close()
     End Sub
 
@@ -210,6 +226,33 @@ Public Class LayerTests
         Assert.Equal({"Confirm Remove Layer"}, asked)
         Assert.Equal(1, map.MapLayers.Count)
         Assert.Equal({"Squares"}, nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LayerTreeGroupsLayersOfOneNameAndReordersInsideTheGroup()
+        Dim map As MapControl = NewMap(400, 300)
+        For i As Integer = 1 To 3
+            map.MapLayers.Add(Polygons(), "group")
+        Next
+        Dim keys() As String = Enumerable.Range(0, 3).Select(Function(i) map.MapLayers(i).Key).ToArray
+        ' The group is checked while any of its layers shows, the first one listed too.
+        map.MapLayers(0).Visible = False
+        map.MapLayers(1).Visible = False
+        Dim tree As New LayerTree With {.MapControl = map}
+        Dim host As Form = Show(tree)
+        Dim view As TreeView = Find(Of TreeView)(tree, "TreeView")
+        Dim group As TreeNode = view.Nodes.Cast(Of TreeNode).Single
+        Assert.True(group.Checked)
+
+        ' The top layer of the group dragged onto its bottom one goes to the bottom.
+        Dim errors As Integer = 0
+        AddHandler map.MapException, Sub(s, e) errors += 1
+        group.Expand()
+        Dim first As Rectangle = group.Nodes(0).Bounds
+        DragWithMouse(view, New System.Drawing.Point(first.X + 5, first.Y + first.Height \ 2), 0, 2 * first.Height)
+        Assert.Equal(0, errors)
+        Assert.Equal({keys(2), keys(0), keys(1)}, Enumerable.Range(0, 3).Select(Function(i) map.MapLayers(i).Key))
         host.Close()
     End Sub
 

@@ -42,6 +42,16 @@ Public Class MapControlTests
         Assert.Equal({0, 1}, drawn)
         Assert.Equal(1, redraws)
 
+        ' Every For Each over one collection starts anew, a nested one too.
+        Dim layers As Layers = map.MapLayers
+        Dim pairs As Integer = 0
+        For Each a As Layer In layers
+            For Each b As Layer In layers
+                pairs += 1
+            Next
+        Next
+        Assert.Equal(4, pairs)
+
         Assert.Throws(Of FileNotFoundException)(Function() map.MapLayers.Add(Path.Combine(TempDir, "missing.shp")))
     End Sub
 
@@ -51,6 +61,11 @@ Public Class MapControlTests
         map.MapUnits = Units.Degrees
         map.MapLayers.Add(Points())
         Assert.Equal(Units.Degrees, map.MapUnits)
+        ' The whole globe, 180 degrees tall, is still in degrees.
+        Dim world As MapControl = NewMap()
+        world.MapUnits = Units.Degrees
+        world.MapLayers.Add(MakeShapefile("world", Square(-180, -90, 180)))
+        Assert.Equal(Units.Degrees, world.MapUnits)
         map.MapLayers.Add(MakeShapefile("wide", Square(-2000, 0, 3000)))
         Assert.Equal(Units.Meters, map.MapUnits)
         Assert.Equal(New Extent(-2000, 0, 1000, 3000), map.MapExtent)

@@ -45,6 +45,17 @@ Public Class MapFileTests
 
         Assert.False(map.Open(""))
         Assert.Equal(0, map.MapLayers.Count)
+
+        ' A bare file name is saved in the current folder.
+        map.MapLayers.Add(Points())
+        Dim folder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = TempDir
+        Try
+            Assert.True(map.Save("bare.map"))
+        Finally
+            Environment.CurrentDirectory = folder
+        End Try
+        Assert.True(IO.File.Exists(Path.Combine(TempDir, "bare.map")))
     End Sub
 
     <Fact>

@@ -73,8 +73,11 @@ Public Class OutputTests
                                      c.Response.Close()
                                  End Sub, Nothing)
         Dim map As MapControl = PolygonMap()
-        Dim loaded As Integer = 0
-        AddHandler map.WMSLoaded, Sub(s, e) loaded += 1
+        Dim loaded As Integer = 0, offThread As Boolean = False
+        AddHandler map.WMSLoaded, Sub(s, e)
+                                      loaded += 1
+                                      offThread = offThread Or map.InvokeRequired
+                                  End Sub
         map.BackgroundWMS = "http://127.0.0.1:" & port & "/wms?SERVICE=WMS&LAYERS=x&BBOX=0,0,1,1"
         map.Redraw()
         Dim until As Date = Date.Now.AddSeconds(10)
@@ -97,6 +100,8 @@ Public Class OutputTests
             Pump(50)
         Loop
         Assert.Equal(2, loaded)
+        ' The response is handled on the control's own thread.
+        Assert.False(offThread)
         Pump(200)
         Assert.Equal(Cursors.Hand, map.Cursor)
     End Sub

@@ -43,6 +43,11 @@ Public Class OverlayTests
         map.MapTitle.Enabled = True
         map.MapUnits = Units.Meters
         map.Redraw()
+        ' Both ways of drawing the bar report that it was drawn.
+        Assert.True(map.MapScaleBar.Redraw())
+        Using b As New Bitmap(200, 40), g As Graphics = Graphics.FromImage(b)
+            Assert.True(map.MapScaleBar.DrawScalebar(50000, g, New Rectangle(0, 0, 200, 40)))
+        End Using
         Assert.True(map.MapScaleBar.Visible)
         Assert.True(map.MapTitle.Visible)
         Dim bar = Function() CType(map.MapScaleBar.Image, Bitmap)
@@ -67,6 +72,21 @@ Public Class OverlayTests
         Dim left As Integer = map.MapLegend.Left
         DragWithMouse(map.MapLegend, New Point(5, 5), 60)
         Assert.True(map.MapLegend.Left > left + 20)
+
+        ' Files dragged over the legend are no map error.
+        Dim errors As Integer = 0
+        AddHandler map.MapException, Sub(s, e) errors += 1
+        Dim files As New DragEventArgs(New DataObject(DataFormats.FileDrop, {"a.shp"}), 0, 10, 10, DragDropEffects.All, DragDropEffects.None)
+        CallProtected(map.MapLegend, "OnDragEnter", files)
+        CallProtected(map.MapLegend, "OnDragOver", files)
+        Assert.Equal(0, errors)
+
+        ' A title dragged off the map and dropped there stays put when a later drag leaves it.
+        map.MapTitle.Location = New Point(10, 10)
+        DragWithMouse(map.MapTitle, New Point(3, 3), 0, 400)
+        Dim placed As Point = map.MapTitle.Location
+        CallProtected(map.MapTitle, "OnDragLeave", EventArgs.Empty)
+        Assert.Equal(placed, map.MapTitle.Location)
     End Sub
 
     <Fact>
@@ -94,5 +114,14 @@ Public Class OverlayTests
         map.Redraw()
         Assert.Equal(Color.Yellow.ToArgb, CanvasImage(map).GetPixel(1, 1).ToArgb)
         Assert.True(HasColor(CType(map.MapLegend.Image, Bitmap), Color.Lime))
+
+        ' A map without legend and scale bar: OK leaves the title as it is.
+        Dim bare As MapControl = TwoLayerMap()
+        bare.MapLegend = Nothing
+        bare.MapScaleBar = Nothing
+        bare.MapTitle.Text = "Kept"
+        Dim again As New MapOptionsDialog With {.MapControl = bare}
+        Dismissing(Sub() again.ShowDialog(), Sub(f) ClickButton(f, "OK"))
+        Assert.Equal("Kept", bare.MapTitle.Text)
     End Sub
 End Class

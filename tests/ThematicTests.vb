@@ -82,7 +82,7 @@ Public Class ThematicTests
         With l.Thematic
             .Classify(0, 100, 4)
             Assert.Equal(4, .DataRangeCount)
-            Assert.Equal(25, .DataRange(1).Maximum)
+            Assert.Equal(50, .DataRange(1).Maximum)
             Assert.Equal({Double.NegativeInfinity, 25, 50, 75}, .DataRanges.Select(Function(r) r.Minimum))
             .Classify(0, 100, 50.0)
             Assert.Equal(2, .DataRangeCount)
@@ -95,6 +95,12 @@ Public Class ThematicTests
             ' Reordered, the open outer classes keep their ends.
             .DataRangeOrder = SortOrder.Descending
             Assert.Equal({"90 - 60", "60 - 30", "30 - 0"}, .DataRanges.Select(Function(r) r.Label))
+            ' Descending, the first range is open upward, each next one ends where the one before
+            ' starts, and a lower limit written to the last one reads back.
+            Assert.Equal(Double.PositiveInfinity, .DataRange(0).Maximum)
+            Assert.Equal(.DataRange(0).Minimum, .DataRange(1).Maximum)
+            .DataRange(2).Minimum = 10
+            Assert.Equal(10, .DataRange(2).Minimum)
             .DataRangeOrder = SortOrder.Ascending
 
             ' The legend of the second, current parameter is saved under its name and read back.
@@ -146,7 +152,7 @@ Public Class ThematicTests
                                               ClickButton(f, "OK")
                                           End Sub)
         Assert.Equal(4, l.Thematic.DataRangeCount)
-        Assert.Equal(10, l.Thematic.DataRange(1).Maximum)
+        Assert.Equal(20, l.Thematic.DataRange(1).Maximum)
         Assert.Equal(Color.Blue.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
 
         ' Cancel puts the classes back.
@@ -166,6 +172,12 @@ Public Class ThematicTests
         Assert.Equal(Color.Red.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
         map.Redraw()
         Assert.Equal(l.Thematic.DataRanges(2).Color.ToArgb, PixelAt(map, 75, 25).ToArgb)
+
+        ' Fewer ranges let go of a cell in a row they remove.
+        Find(Of DataGrid)(panel, "GridRanges").CurrentCell = New DataGridCell(3, 2)
+        Find(Of ComboBox)(panel, "ComboRanges").SelectedIndex = 0
+        panel.Commit()
+        Assert.Equal(2, l.Thematic.DataRangeCount)
         host.Close()
     End Sub
 
@@ -201,6 +213,15 @@ Public Class ThematicTests
         Assert.NotEqual(Color.White.ToArgb, CanvasImage(map).GetPixel(big.X + 12, big.Y).ToArgb)
         Dim small As System.Drawing.Point = at(90, 40)
         Assert.Equal(Color.White.ToArgb, CanvasImage(map).GetPixel(small.X + 12, small.Y).ToArgb)
+
+        ' A layer with neither a colour nor a size thematic keeps both off when committed after it.
+        Dim plain As Layer = map.MapLayers.Add(shp, Path.ChangeExtension(shp, ".dbf"), "plain")
+        plain.Thematic.SymbolColorThematic = False
+        plain.Thematic.SymbolSizeThematic = False
+        Dim options As New ThematicRangeOptions With {.MapLayer = l}
+        options.MapLayer = plain
+        options.Commit()
+        Assert.False(plain.Thematic.SymbolColorThematic Or plain.Thematic.SymbolSizeThematic)
     End Sub
 
     <Fact>
@@ -209,12 +230,15 @@ Public Class ThematicTests
         Dim map As MapControl = DataMap(l)
         Dim table As String = Path.Combine(TempDir, "steps.txt")
         File.WriteAllLines(table, {"ID" & vbTab & "P@1" & vbTab & "P@2" & vbTab & "P@3" & vbTab & "Q@1", "1" & vbTab & "1" & vbTab & "2" & vbTab & "3" & vbTab & "9", "2" & vbTab & "1" & vbTab & "2" & vbTab & "3" & vbTab & "9"})
+        ' The navigated layer lies above the first one.
+        l = map.MapLayers.Add(Points())
         l.Thematic.OpenData(table)
         Dim nav As New DataNavigate
         Dim host As New Form
         host.Controls.Add(nav)
         host.Show()
         nav.MapControl = map
+        nav.MapLayer = l
         Dim said As New List(Of String)
         AddHandler nav.Navigate, Sub(s, e) said.Add(CStr(e.Obj))
         Dim data As ThematicData = l.Thematic.Data
@@ -243,6 +267,7 @@ Public Class ThematicTests
         Loop
         press("stop")
         Assert.Equal(1, data.TimeStep)
+        Assert.Equal(l.Key, nav.MapLayer.Key)
 
         nav.Parameter = 5
         Assert.Equal(2, nav.Parameter)

@@ -36,6 +36,7 @@ Public NotInheritable Class Display : Implements IDisposable
       If Not myBitmap Is Nothing Then
         myBitmap.Dispose()
       End If
+      If Not myStore Is Nothing Then myStore.Dispose() : myStore = Nothing
       If Not Com Is Nothing Then
         Com.ReleaseDisplay()
       End If
@@ -426,9 +427,10 @@ Public NotInheritable Class Display : Implements IDisposable
   Public Sub Copy()
     Try
       Dim d As New DataObject
-      ' Stored as a DIB. Clipboard access requires an STA thread; otherwise the exception is
-      ' reported through RaiseMapException.
-      d.SetData(DataFormats.Dib, myBitmap)
+      ' Stored as a bitmap, which the clipboard offers other programs as a DIB too. Clipboard
+      ' access requires an STA thread; otherwise the exception is reported through
+      ' RaiseMapException.
+      d.SetData(DataFormats.Bitmap, myBitmap)
       Clipboard.SetDataObject(d)
     Catch ex As Exception
       If myControl IsNot Nothing Then
@@ -527,6 +529,7 @@ Public NotInheritable Class Display : Implements IDisposable
   '///<summary>Stores display image. Restore method can reload the stored image.</summary>
   Public Sub Store()
     ' Cloned so that later drawing into myBitmap does not change the stored copy.
+    If myStore IsNot Nothing Then myStore.Dispose()
     myStore = CType(myBitmap.Clone, Bitmap)
   End Sub
 

@@ -45,7 +45,7 @@ Public NotInheritable Class GridLayer : Implements IDisposable
         '<summary>Null value (meaning an error or missing data) in the grid layer.</summary>
         Get
             ' Fallback order: the Properties no-data maximum, then ZData.NoData, then -999.
-            If Not myLayer.ZData.Properties Is Nothing Then
+            If Not myLayer.ZData Is Nothing AndAlso Not myLayer.ZData.Properties Is Nothing Then
                 Return myLayer.ZData.Properties.NoDataValue.Max
             ElseIf Not myLayer.ZData Is Nothing Then
                 Return myLayer.ZData.NoData
@@ -76,9 +76,8 @@ Public NotInheritable Class GridLayer : Implements IDisposable
                     r1 = Math.Max(Math.Min(r1, .Rows), 1) : c1 = Math.Max(Math.Min(c1, .Cols), 1)
                     r2 = Math.Max(Math.Min(r2, .Rows), 1) : c2 = Math.Max(Math.Min(c2, .Cols), 1)
                     Dim rst As Boolean = .FindCells(c1, r1, c2, r2, col, row, CType(1, DraberioGrid3.slOption))
-                    If rst Then
-                        .ZData.GetDataCells(col, row, val)
-                    End If
+                    If Not rst Then Return Nothing
+                    .ZData.GetDataCells(col, row, val)
                     Dim l(col.Length - 1) As Point3D
                     For i As Integer = 0 To col.Length - 1
                         ' The returned arrays are 1-based, hence i + 1. Rows count downward from

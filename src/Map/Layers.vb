@@ -78,12 +78,11 @@ Partial Public NotInheritable Class Layers
 
 #Region "Enumerator"
     ''' <summary>
-    ''' The enumeration position lives on the collection itself and GetEnumerator doesn't rewind it,
-    ''' so call Reset before enumerating again; nested loops share one position.
+    ''' Each For Each gets its own position over the same layers, and disposes only that.
     ''' </summary>
     Private myEnum As Integer = -1
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return CType(Me, IEnumerator)
+        Return New Layers(myControl, Com)
     End Function
 
     Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
@@ -118,11 +117,11 @@ Partial Public NotInheritable Class Layers
         fs.Close()
 
         Dim l As ILayer = Com.Add(LayerFile)
-        ' An extent wider than 1000 or taller than 100 can't be in degrees, e.g. 0 to 5000 wide
+        ' An extent wider than 1000 or taller than 180 can't be in degrees, e.g. 0 to 5000 wide
         ' switches the map to meters. This check runs even when loading failed.
         If myControl.MapUnits = Units.Degrees Then
             Dim ext As Extent = myControl.MapExtent
-            If ext.XMax - ext.XMin > 1000 Or ext.YMax - ext.YMin > 100 Then
+            If ext.XMax - ext.XMin > 1000 Or ext.YMax - ext.YMin > 180 Then
                 myControl.MapUnits = Units.Meters
             End If
         End If

@@ -65,13 +65,14 @@ Public NotInheritable Class Legend
         End If
         Try
             ' Marks a drag in progress; OnDragLeave acts only while this is set, and OnDragDrop
-            ' clears it.
+            ' or the end of the drag clears it.
             Me.Tag = "drag"
             myDragPoint.X = e.X
             myDragPoint.Y = e.Y
             ' The drag data is the control Name, so only drags carrying exactly this text move the
             ' legend.
             Me.DoDragDrop(Me.Name, DragDropEffects.Move)
+            Me.Tag = ""
         Catch ex As Exception
             If Not (myControl Is Nothing) Then
                 myControl.RaiseMapException(Me, ex)
@@ -88,7 +89,7 @@ Public NotInheritable Class Legend
             Exit Sub
         End If
         Try
-            If e.Data.GetData(DataFormats.Text).ToString = Me.Name Then
+            If CStr(e.Data.GetData(DataFormats.Text)) = Me.Name Then
                 e.Effect = DragDropEffects.Move
                 ' e.X and e.Y are screen coordinates. Storing their offset from Location keeps
                 ' that gap fixed while OnDragOver moves the legend, so it does not jump to the
@@ -112,7 +113,7 @@ Public NotInheritable Class Legend
             Exit Sub
         End If
         Try
-            If e.Data.GetData(DataFormats.Text).ToString = Me.Name Then
+            If CStr(e.Data.GetData(DataFormats.Text)) = Me.Name Then
                 Me.Location = New Point(e.X - myDragPoint.X, e.Y - myDragPoint.Y)
             End If
         Catch ex As Exception

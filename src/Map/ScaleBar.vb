@@ -190,7 +190,7 @@ Public NotInheritable Class ScaleBar
             If myControl Is Nothing Then Return False
             ' The previous bitmap is disposed before a new one of the current client size replaces
             ' it.
-            If Me.Image IsNot Nothing Then Me.Image.Dispose()
+            If Me.Image IsNot Nothing Then Me.Image.Dispose() : Me.Image = Nothing
             Dim i As New Bitmap(Me.ClientRectangle.Width, Me.ClientRectangle.Height, PixelFormat.Format32bppArgb)
             Me.Image = i ' Bitmap erzeugen, zum Zeichnen vorbereiten und erst nach dem Zeichenvorgang An die PictureBox zuweisen
             Dim g As System.Drawing.Graphics = Nothing
@@ -201,7 +201,7 @@ Public NotInheritable Class ScaleBar
                 g.Clear(Me.BackColor)
                 g.TextRenderingHint = myTRH
                 ' DrawScalebar takes the scale number: metres per pixel times the dots per metre.
-                Me.DrawScalebar(myControl.MapScale * myControl.MapUnitsMeter * 39.3700787 * (g.DpiX + g.DpiY) / 2, g, Me.ClientRectangle)
+                DrawScalebar = Me.DrawScalebar(myControl.MapScale * myControl.MapUnitsMeter * 39.3700787 * (g.DpiX + g.DpiY) / 2, g, Me.ClientRectangle)
                 g.Dispose()
             End If
         Catch
@@ -354,6 +354,8 @@ Public NotInheritable Class ScaleBar
             ri.Y = ri.Y + hs
             g.FillRectangle(Bg, ri)
             g.DrawRectangle(p, ri)
+            p.Dispose() : sf.Dispose()
+            Return True
 
         Catch e As Exception
             If myControl IsNot Nothing Then

@@ -190,7 +190,7 @@ Namespace Map
                 Select Case myLayer.LayerType
                     Case LayerTypes.Vector
                         With DirectCast(myLayer.Com, DraberioMap3.CVectorLayer)
-                            If Not .Data.Valid Then Return Nothing
+                            If .Data Is Nothing OrElse Not .Data.Valid Then Return Nothing
                             Dim idx As System.Array = .Data.GetIndex
                             Dim strarr(idx.Length - 1) As String
                             ' CopyTo needs elements that can be stored in a String array;
@@ -252,8 +252,8 @@ Namespace Map
                             End If
                         Else
                             ' Descending: the lower bound is read one position further on. Indexes
-                            ' from NrOfClasses - 1 upward return negative infinity.
-                            If myIndex < .NrOfClasses - 1 Then
+                            ' from NrOfClasses upward return negative infinity.
+                            If myIndex < .NrOfClasses Then
                                 Return .Limit(myIndex + 1)
                             Else
                                 Return Double.NegativeInfinity
@@ -290,13 +290,14 @@ Namespace Map
                             If myIndex = .NrOfClasses Then
                                 Return Double.PositiveInfinity
                             Else
-                                Return .Limit(myIndex)
+                                Return .Limit(myIndex + 1)
                             End If
                         Else
+                            ' Descending: the first range has no upper bound.
                             If myIndex < 1 Then
-                                Return Double.NegativeInfinity
+                                Return Double.PositiveInfinity
                             Else
-                                Return .Limit(myIndex + 1)
+                                Return .Limit(myIndex)
                             End If
                         End If
                     End With

@@ -531,8 +531,8 @@ LayerIsGrid:
                 .ClassificationType = DraberioMapLibrary3.CLASS_TYPE.STEPFROMMIN
                 .MaxValue = Max
                 .MinValue = Min
-                .Reclassify()
                 .StepValue = Interval
+                .Reclassify()
                 .ClassificationType = DraberioMapLibrary3.CLASS_TYPE.LIMIT_LIST
                 .ClassificationFlipped = False
                 .ColorScheme = DraberioMapLibrary3.COLOR_SCHEME.COLORS_FIXED

@@ -52,6 +52,7 @@ Namespace Map
                     ' DoDragDrop blocks until the drop ends, so the base OnMouseDown runs only
                     ' afterwards.
                     Me.DoDragDrop(Me.Name, DragDropEffects.Move)
+                    Me.Tag = ""
                 Catch ex As Exception
                     If myControl IsNot Nothing Then myControl.RaiseMapException(Me, ex)
                 End Try
@@ -64,9 +65,9 @@ Namespace Map
                 Return
             ElseIf Me.Enabled And (myControl IsNot Nothing) Then
                 Try
-                    ' GetData returns Nothing for non-text data, and ToString then throws; the
-                    ' catch passes that exception to RaiseMapException.
-                    If e.Data.GetData(DataFormats.Text).ToString = Me.Name Then
+                    ' GetData returns Nothing for non-text data, which CStr turns into an empty
+                    ' string that matches no name.
+                    If CStr(e.Data.GetData(DataFormats.Text)) = Me.Name Then
                         e.Effect = DragDropEffects.Move
                         ' Drag X and Y are screen coordinates. Storing their distance from
                         ' Location lets OnDragOver keep that distance while moving.
@@ -84,7 +85,7 @@ Namespace Map
                 Return
             ElseIf Me.Enabled And (myControl IsNot Nothing) Then
                 Try
-                    If e.Data.GetData(DataFormats.Text).ToString = Me.Name Then
+                    If CStr(e.Data.GetData(DataFormats.Text)) = Me.Name Then
                         Me.Location = New Point(e.X - myDragPoint.X, e.Y - myDragPoint.Y)
                     End If
                 Catch ex As Exception

@@ -97,7 +97,7 @@ Public NotInheritable Class VectorLayer : Implements IDisposable
     End Function
     Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
       myEnum += 1
-      Return myEnum < myParent.myLayer.Vectors.Count
+      Return myEnum < Count
     End Function
     Public Sub Reset() Implements System.Collections.IEnumerator.Reset
       myEnum = -1

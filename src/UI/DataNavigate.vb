@@ -338,12 +338,12 @@ Public Class DataNavigate
 
     Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick
 
-        If myControl Is Nothing Then
+        If myControl Is Nothing OrElse myData Is Nothing Then
             Timer.Stop()
             Return
         End If
 
-        myLayer = myControl.MapLayers.Item(0)
+        If myLayer Is Nothing Then myLayer = myControl.MapLayers.Item(0)
 
         If myStep > 0 Then
             ' The timer is stopped during the update and redraw and restarted afterwards, so ticks

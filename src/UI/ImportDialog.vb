@@ -42,6 +42,7 @@ Public Class ImportDialog
             ComboName.Items.Add("None (blank)")
             ComboName.SelectedIndex = 0
             If Com.NrOfAttributes > 0 Then
+                ComboID.Enabled = True : ComboName.Enabled = True
                 Dim I As Short
                 For I = 1 To Com.NrOfAttributes
                     ComboID.Items.Add(Com.AttributeField(I))
@@ -198,14 +199,14 @@ Public Class ImportDialog
     End Sub
 
     ''' <summary>
-    ''' Any empty or unparsable text in either box makes Double.Parse throw, and the Catch cancels.
-    ''' Double.Parse follows the current culture. For example, Xmin 10 with Xmax 5 cancels, and Xmin
+    ''' Empty or unparsable text in the box itself makes Double.Parse throw, and the Catch cancels;
+    ''' an empty partner box is not compared. Double.Parse follows the current culture. For example, Xmin 10 with Xmax 5 cancels, and Xmin
     ''' 10 with Xmax 20 passes.
     ''' </summary>
     Private Sub TextXmin_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextXmin.Validating
         Try
             Dim D As Double = Double.Parse(TextXmin.Text)
-            If Not TextXmax.Text Is Nothing Then
+            If TextXmax.Text <> "" Then
                 If D >= Double.Parse(TextXmax.Text) Then
                     e.Cancel = True
                 End If
@@ -217,7 +218,7 @@ Public Class ImportDialog
     Private Sub TextYmin_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextYmin.Validating
         Try
             Dim D As Double = Double.Parse(TextYmin.Text)
-            If Not TextYmax.Text Is Nothing Then
+            If TextYmax.Text <> "" Then
                 If D >= Double.Parse(TextYmax.Text) Then
                     e.Cancel = True
                 End If
@@ -229,7 +230,7 @@ Public Class ImportDialog
     Private Sub TextXmax_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextXmax.Validating
         Try
             Dim D As Double = Double.Parse(TextXmax.Text)
-            If Not TextXmin.Text Is Nothing Then
+            If TextXmin.Text <> "" Then
                 If D <= Double.Parse(TextXmin.Text) Then
                     e.Cancel = True
                 End If
@@ -241,7 +242,7 @@ Public Class ImportDialog
     Private Sub TextYmax_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextYmax.Validating
         Try
             Dim D As Double = Double.Parse(TextYmax.Text)
-            If Not TextYmin.Text Is Nothing Then
+            If TextYmin.Text <> "" Then
                 If D <= Double.Parse(TextYmin.Text) Then
                     e.Cancel = True
                 End If

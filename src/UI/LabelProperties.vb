@@ -33,7 +33,7 @@ Public NotInheritable Class LabelProperties
 		If Not (myLayer Is Nothing) Then
 			' With no TextLabel the panel shows labels as hidden and skips filling the lists.
 			If myLayer.TextLabel Is Nothing Then
-				ComboParameter.SelectedItem = 0
+				ComboParameter.SelectedIndex = 0
 				ComboPosition.SelectedIndex = -1
 				CheckVisible.Checked = False
 				Exit Sub
@@ -70,9 +70,9 @@ Public NotInheritable Class LabelProperties
 						ComboParameter.SelectedIndex = 2
 						ComboPosition.SelectedIndex = 2
 					Case Map.TextLabel.LabelStyles.LabelAbove, Map.TextLabel.LabelStyles.LabelAside, Map.TextLabel.LabelStyles.LabelCenter
-						' The index equals Data.Parameter because the parameter list starts after
-						' "<No Labels>" at index 0.
-						ComboParameter.SelectedIndex = myLayer.Thematic.Data.Parameter
+						' The index equals the label's Parameter because the parameter list starts
+						' after "<No Labels>" at index 0.
+						ComboParameter.SelectedIndex = .Parameter
 						' Position index is Style minus 1. It lines up with Above/Aside/Center
 						' only if LabelAbove is 1 and LabelAside and LabelCenter follow it in that
 						' order.
@@ -149,10 +149,11 @@ Public NotInheritable Class LabelProperties
 							.Parameter = 0
 						Case 1
 							' Adds the position index to IDAbove, so the ID styles must be
-							' consecutive in the same order as the ComboPosition items.
-							.Style = Map.TextLabel.LabelStyles.IDAbove + ComboPosition.SelectedIndex
+							' consecutive in the same order as the ComboPosition items; with no
+							' position chosen, the first one is taken.
+							.Style = Map.TextLabel.LabelStyles.IDAbove + Math.Max(0, ComboPosition.SelectedIndex)
 						Case 2
-							.Style = Map.TextLabel.LabelStyles.NameAbove + ComboPosition.SelectedIndex
+							.Style = Map.TextLabel.LabelStyles.NameAbove + Math.Max(0, ComboPosition.SelectedIndex)
 					End Select
 				Else
 					' Item 0 is always "<No Labels>", so the combo index equals the parameter
@@ -162,7 +163,7 @@ Public NotInheritable Class LabelProperties
 						.Style = Map.TextLabel.LabelStyles.None
 					Else
 						' Same offset rule as the ID and Name styles, starting from LabelAbove.
-						.Style = Map.TextLabel.LabelStyles.LabelAbove + ComboPosition.SelectedIndex
+						.Style = Map.TextLabel.LabelStyles.LabelAbove + Math.Max(0, ComboPosition.SelectedIndex)
 					End If
 				End If
 				

@@ -189,8 +189,10 @@ Namespace UI
             If TextScaleMax.Text.Trim.Length > 0 Then l.ScaleMaximum = Double.Parse(TextScaleMax.Text)
 
             l.Visible = CheckVisible.Checked
-            l.Selectable = CheckSelectable.Checked
             l.LegendVisible = CheckInLegend.Checked
+            ' An image layer has none of the styles below; their controls still hold another layer's.
+            If l.LayerType = Map.LayerTypes.Image Then Exit Sub
+            l.Selectable = CheckSelectable.Checked
 
             l.LineStyle = ComboLine.SelectedIndex
             l.LineColor = ColorLine.BackColor
@@ -286,6 +288,7 @@ Namespace UI
                         mySymbol.Font = New Font(d.FontName, mySymbol.Font.Size, GraphicsUnit.Pixel)
                         mySymbol.Character = d.Character
                     End If
+                    d.Dispose()
                 Case 5
                     Dim d As OpenFileDialog = New OpenFileDialog
                     d.FileName = myLayer.PointSymbol.Picture

@@ -212,7 +212,7 @@ Partial Public NotInheritable Class LayerTree
                                 .SelectedImageIndex = n.ImageIndex
                             End With
                             n.Tag = Nothing
-                            n.Checked = False
+                            n.Checked = n.Nodes(0).Checked
                         End If
                         n = n.Nodes.Add(myLayers(i).Name)
                         n.Tag = myLayers(i).Key
@@ -345,7 +345,7 @@ Partial Public NotInheritable Class LayerTree
                             With TreeView.SelectedNode
                                 .Checked = myLayers(I).Visible
                                 .Text = myLayers(I).Name
-                                If ShowIcons Then ImageList.Images(.ImageIndex) = myLayers(I).LegendImage(ImageList.ImageSize, New Point(0, 3), New Drawing.Size(icoy - 2, icoy - 6), TreeView.BackColor)
+                                If ShowIcons Then ImageList.Images(.ImageIndex) = myLayers(I).LegendImage(ImageList.ImageSize, New Point(0, 3), New Drawing.Size(icoy - 2, icoy - 4), TreeView.BackColor)
                             End With
                             TreeView.Enabled = True
                             RaiseEvent MapLayerChanged(Me, New ObjEventArgs(myLayers(I)))
@@ -467,7 +467,7 @@ Partial Public NotInheritable Class LayerTree
                                 ' it goes to the top level at the group's position.
                                 If .Item(d).Equals(Pos) And Not myDragNode.Tag Is Nothing Then
                                     myDragNode.Remove()
-                                    If .Item(d).Parent.Text = myDragNode.Text Then
+                                    If Pos.Parent.Text = myDragNode.Text Then
                                         .Insert(d, myDragNode)
                                     Else
                                         TreeView.Nodes.Insert(c, myDragNode)
@@ -576,6 +576,8 @@ Partial Public NotInheritable Class LayerTree
                   System.Windows.Forms.DialogResult.Yes Then
                     myLayers.Remove(I)
                     TreeView.Nodes.Remove(TreeView.SelectedNode)
+                    If Not (myMapControl Is Nothing) Then myMapControl.Redraw()
+                    RaiseEvent MapLayersChanged(Me, New ObjEventArgs(myLayers))
                 End If
             End If
         End If

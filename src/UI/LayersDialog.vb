@@ -72,7 +72,7 @@ Namespace UI
             Set(ByVal Value As MapControl)
                 myMapControl = Value
                 ' The layer collection is replaced by the control's own collection.
-                myLayers = myMapControl.MapLayers
+                If Not (myMapControl Is Nothing) Then myLayers = myMapControl.MapLayers
                 Me.LayerTree.LayerProperties = Me.LayerProperties
 
                 Me.LayerTree.MapControl = Value
@@ -104,7 +104,7 @@ Namespace UI
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Catch ex As Exception
-                myMapControl.RaiseMapException(Me, ex)
+                If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
             End Try
 
         End Sub
@@ -119,7 +119,7 @@ Namespace UI
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Catch ex As Exception
-                myMapControl.RaiseMapException(Me, ex)
+                If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
             End Try
 
         End Sub
@@ -177,6 +177,7 @@ Namespace UI
                     Case 3  'Move Up
                         With Me.LayerTree.TreeView
                             Dim selectedNode As System.Windows.Forms.TreeNode = .SelectedNode
+                            If selectedNode Is Nothing Then Exit Select
                             ' The parent and index are read before Remove, because a removed node
                             ' no longer has a parent or a place among its siblings.
                             Dim parentNode As System.Windows.Forms.TreeNode = .SelectedNode.Parent
@@ -199,6 +200,7 @@ Namespace UI
                     Case 4  'Move Down
                         With Me.LayerTree.TreeView
                             Dim selectedNode As System.Windows.Forms.TreeNode = .SelectedNode
+                            If selectedNode Is Nothing Then Exit Select
                             Dim parentNode As System.Windows.Forms.TreeNode = .SelectedNode.Parent
                             Dim selectedNodeIndex As Integer = selectedNode.Index
 
@@ -224,7 +226,7 @@ Namespace UI
                     myMapControl.Redraw()
                 End If
             Catch ex As Exception
-                myMapControl.RaiseMapException(Me, ex)
+                If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
             End Try
 
         End Sub

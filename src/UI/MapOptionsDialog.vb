@@ -48,7 +48,9 @@ Namespace UI
             ' Only a non-empty URL switches the WMS option on.
             If Not myControl.BackgroundWMS = Nothing AndAlso myControl.BackgroundWMS.Length > 0 Then
                 UrlWMS.Text = myControl.BackgroundWMS
-                ' This raises CheckWMS_CheckedChanged, which enables UrlWMS.
+                ' This raises CheckWMS_CheckedChanged, which enables UrlWMS; disabled, the box
+                ' shows no warning for the URL already set.
+                CheckWMS.Enabled = False
                 CheckWMS.Checked = True
                 CheckWMS.Enabled = True
             End If
@@ -59,7 +61,7 @@ Namespace UI
             ' The map units value is used as an index into the eight ComboUnits entries, so their
             ' order must match it; a value outside 0 to 7 throws.
             Me.ComboUnits.SelectedIndex = myControl.MapUnits
-            Me.SetControls(myControl)
+            Me.SetControls(myControl.MapTitle)
         End Sub
 
         ''' <summary>
@@ -74,20 +76,29 @@ Namespace UI
             If myItem = 2 Then GetControls(myControl.MapLegend)
             If myItem = 3 Then GetControls(myControl.MapScaleBar)
 
-            myControl.MapTitle.Enabled = ListAnno.Items(0).Checked
-            ' Visible follows Enabled; only the legend and scale bar are redrawn.
-            myControl.MapTitle.Visible = myControl.MapTitle.Enabled
+            ' A missing annotation is skipped, as in Init.
+            If Not myControl.MapTitle Is Nothing Then
+                myControl.MapTitle.Enabled = ListAnno.Items(0).Checked
+                ' Visible follows Enabled; only the legend and scale bar are redrawn.
+                myControl.MapTitle.Visible = myControl.MapTitle.Enabled
+            End If
 
-            myControl.MapSubTitle.Enabled = ListAnno.Items(1).Checked
-            myControl.MapSubTitle.Visible = myControl.MapSubTitle.Enabled
+            If Not myControl.MapSubTitle Is Nothing Then
+                myControl.MapSubTitle.Enabled = ListAnno.Items(1).Checked
+                myControl.MapSubTitle.Visible = myControl.MapSubTitle.Enabled
+            End If
 
-            myControl.MapLegend.Enabled = ListAnno.Items(2).Checked
-            myControl.MapLegend.Visible = myControl.MapLegend.Enabled
-            If myControl.MapLegend.Visible Then myControl.MapLegend.Redraw()
+            If Not myControl.MapLegend Is Nothing Then
+                myControl.MapLegend.Enabled = ListAnno.Items(2).Checked
+                myControl.MapLegend.Visible = myControl.MapLegend.Enabled
+                If myControl.MapLegend.Visible Then myControl.MapLegend.Redraw()
+            End If
 
-            myControl.MapScaleBar.Enabled = ListAnno.Items(3).Checked
-            myControl.MapScaleBar.Visible = myControl.MapScaleBar.Enabled
-            If myControl.MapScaleBar.Visible Then myControl.MapScaleBar.Redraw()
+            If Not myControl.MapScaleBar Is Nothing Then
+                myControl.MapScaleBar.Enabled = ListAnno.Items(3).Checked
+                myControl.MapScaleBar.Visible = myControl.MapScaleBar.Enabled
+                If myControl.MapScaleBar.Visible Then myControl.MapScaleBar.Redraw()
+            End If
 
             myControl.BackColor = ColorMap.BackColor
             If CheckWMS.Checked Then
@@ -125,6 +136,7 @@ Namespace UI
         End Sub
 
         Private Sub GetControls(ByVal c As Control)
+            If c Is Nothing Then Exit Sub
             Try
                 Dim name As String = CStr(ComboFont.SelectedItem)
                 ' If the size is not a number, Parse throws before anything is assigned, so the

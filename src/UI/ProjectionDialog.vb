@@ -21,8 +21,8 @@ Public Class ProjectionDialog
     Public Property Projection() As String
         Get
             ' The stored string joins "utm south" with "+" so the space split in SetParameters
-            ' keeps it as one token; every "+" is turned back into a space here.
-            Projection = myprojection.Replace("+", " ")
+            ' keeps it as one token; that "+" is turned back into a space here.
+            Projection = myprojection.Replace("utm+south", "utm south")
         End Get
         Set(ByVal Value As String)
             myprojection = Value
@@ -177,8 +177,8 @@ Public Class ProjectionDialog
                 ss = s.Split("=")
 
                 ' Keys are compared in lower case, so "Proj=" from
-                ' ComboProjection_SelectedIndexChanged matches. A datum, ellps or proj token
-                ' without "=" raises IndexOutOfRangeException, handled by the Catch.
+                ' ComboProjection_SelectedIndexChanged matches. A datum, towgs84, ellps or proj
+                ' token without "=" raises IndexOutOfRangeException, handled by the Catch.
                 Select Case (ss(0).ToLower)
                     Case "id"
                         Continue For
@@ -193,7 +193,10 @@ Public Class ProjectionDialog
                         ComboDatum.Enabled = True
 
                     Case "towgs84"
-                        Continue For
+                        'set the datum that has these shift values
+                        ComboDatum.SelectedIndex = -1
+                        defnode = XmlDoc.SelectSingleNode("//Datums/Datum[@towgs84='" & ss(1) & "']")
+                        If (defnode IsNot Nothing) Then ComboDatum.SelectedIndex = ArrayDatums.IndexOf(defnode.Attributes("datum").InnerText)
 
                     Case "ellps"
                         'set selected spheroid
@@ -235,7 +238,7 @@ Public Class ProjectionDialog
                                 End If
                             Next
                         Else
-                            MessageBox.Show("Unknown Projection code: " & s, "Error" & Environment.NewLine & "Please check your custom projections.xml file (or delete it)", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show("Unknown Projection code: " & s & Environment.NewLine & "Please check your custom projections.xml file (or delete it)", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                         End If
                         ComboProjection.Enabled = True
@@ -251,6 +254,10 @@ Public Class ProjectionDialog
                         For i = 1 To 7
                             If (txtParameter(i).Tag Is Nothing) Then Exit For
                             If (txtParameter(i).Tag.ToString = ss(0)) Then txtParameter(i).Text = ss(1)
+                        Next
+                        ' A spheroid written as its axis values in place of ellps is found by them.
+                        For Each defnode In XmlDoc.SelectNodes("//Spheroids/Spheroid")
+                            If (defnode.Attributes(ss(0)) IsNot Nothing AndAlso defnode.Attributes(ss(0)).Value = ss(1)) Then ComboSpheroid.SelectedIndex = ArraySpheroids.IndexOf(defnode.Attributes("ellps").InnerText)
                         Next
 
                 End Select
@@ -353,7 +360,7 @@ Public Class ProjectionDialog
             datum = ArrayDatums.Item(ComboDatum.SelectedIndex).ToString
             n = XmlDoc.SelectSingleNode("//Datums/Datum[@datum='" & datum & "']")
             ' A datum with a towgs84 attribute is written as towgs84=... in place of datum=...;
-            ' SetParameters skips that token and leaves the datum combo as it was.
+            ' SetParameters selects the datum by those values.
             atts = n.Attributes("towgs84")
 
             If (atts Is Nothing) Then
@@ -512,6 +519,8 @@ Public Class ProjectionDialog
             Return True
 
         Catch ex As Exception
+            ' A coordinate system that could not be saved leaves the document too.
+            If (nsav IsNot Nothing AndAlso nsav.ParentNode IsNot Nothing) Then nsav.ParentNode.RemoveChild(nsav)
             MessageBox.Show("Error saving custom projection parameters " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try

@@ -17,9 +17,8 @@ Friend Class ProjectionSave
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         If Me.TextName.Text = "" Or Me.TextID.Text = "" Then
             MessageBox.Show("You must enter both a Name and ID to save a custom projection")
-            ' Replaces the OK result set by the button, so the dialog closes and the caller sees
-            ' Cancel.
-            Me.DialogResult = DialogResult.Cancel
+            ' Replaces the OK result set by the button, so the dialog stays open for the entry.
+            Me.DialogResult = DialogResult.None
         Else
             Me.DialogResult = DialogResult.OK
         End If

@@ -207,7 +207,7 @@ Public NotInheritable Class ThematicProperties
                 For i = 0 To j - 1
                     rangemin(i) = Nothing
                     '-- this conversion back to Alpha!!!
-                    rangemin(i).Color = Drawing.Color.FromArgb(Integer.Parse(.Rows(i).Item(0).ToString, System.Globalization.NumberStyles.HexNumber))
+                    rangemin(i).Color = Drawing.Color.FromArgb(Integer.Parse("FF" & .Rows(i).Item(0).ToString, System.Globalization.NumberStyles.HexNumber))
                     rangemin(i).ColorFixed = CBool(.Rows(i).Item(1))
                     rangemin(i).Minimum = CDbl(.Rows(i).Item(2))
                     rangemin(i).Maximum = CDbl(.Rows(i).Item(3))
@@ -443,7 +443,7 @@ Public NotInheritable Class ThematicProperties
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
             dlg.Dispose()
             frm.Close()
@@ -562,7 +562,7 @@ Public NotInheritable Class ThematicProperties
                     ' displayed order.
                     .RemoveAt(.Count - 1)
                 Next
-                If myGridCell.RowNumber <= n Then
+                If myGridCell.RowNumber >= n Then
                     myGridCell = GridRanges.CurrentCell
                 End If
             End If

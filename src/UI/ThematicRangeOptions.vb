@@ -68,7 +68,7 @@ Namespace UI
                 If myLayerThematic.SymbolSizeThematic Then
                     ComboThematic.SelectedIndex = 2
                 Else
-                    ComboThematic.SelectedIndex = 3
+                    ComboThematic.SelectedIndex = -1
                 End If
             End If
 

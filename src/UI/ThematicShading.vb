@@ -183,6 +183,7 @@ Public NotInheritable Class ThematicShading
         ' Runs after the blanket pass above so that Mid light and Full sun are disabled again when
         ' "Shadow only" is chosen.
         Me.ComboMethod_SelectedIndexChanged(Me.ComboMethod, Nothing)
+        If CheckAutoScale.Checked Then TextScaleFactor.Enabled = False
 
     End Sub
 
@@ -238,8 +239,9 @@ Public NotInheritable Class ThematicShading
     End Sub
 
     Private Sub ComboMethod_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboMethod.SelectedIndexChanged
-        ' Both index 0 ("Shadow only") and -1 (nothing selected) disable these boxes.
-        Dim enable As Boolean = (ComboMethod.SelectedIndex > 0)
+        ' Both index 0 ("Shadow only") and -1 (nothing selected) disable these boxes, as does a
+        ' disabled combo.
+        Dim enable As Boolean = (ComboMethod.SelectedIndex > 0) And ComboMethod.Enabled
 
         TextMidLight.Enabled = enable
         TextFullSun.Enabled = enable
@@ -247,6 +249,10 @@ Public NotInheritable Class ThematicShading
     End Sub
 
     Private Sub ButtonSuggest_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonSuggest.Click
+
+        If myLayer Is Nothing Then Return
+        If myLayer.Thematic Is Nothing Then Return
+        If myLayer.Thematic.Shading Is Nothing Then Return
 
         Me.Cursor = Windows.Forms.Cursors.WaitCursor
 
