@@ -84,6 +84,7 @@ Public Class OverlayTests
         ' A title dragged off the map and dropped there stays put when a later drag leaves it.
         map.MapTitle.Location = New Point(10, 10)
         DragWithMouse(map.MapTitle, New Point(3, 3), 0, 400)
+        Assert.Equal("", CStr(map.MapTitle.Tag))
         Dim placed As Point = map.MapTitle.Location
         CallProtected(map.MapTitle, "OnDragLeave", EventArgs.Empty)
         Assert.Equal(placed, map.MapTitle.Location)

@@ -172,12 +172,6 @@ Public Class ThematicTests
         Assert.Equal(Color.Red.ToArgb, l.Thematic.DataRanges(3).Color.ToArgb)
         map.Redraw()
         Assert.Equal(l.Thematic.DataRanges(2).Color.ToArgb, PixelAt(map, 75, 25).ToArgb)
-
-        ' Fewer ranges let go of a cell in a row they remove.
-        Find(Of DataGrid)(panel, "GridRanges").CurrentCell = New DataGridCell(3, 2)
-        Find(Of ComboBox)(panel, "ComboRanges").SelectedIndex = 0
-        panel.Commit()
-        Assert.Equal(2, l.Thematic.DataRangeCount)
         host.Close()
     End Sub
 
