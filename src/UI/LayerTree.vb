@@ -356,7 +356,7 @@ Partial Public NotInheritable Class LayerTree
                 .Dispose()
             End With
         Catch ex As Exception
-            myMapControl.RaiseMapException(Me, ex)
+            If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
         End Try
     End Sub
 
@@ -408,7 +408,7 @@ Partial Public NotInheritable Class LayerTree
                 End If
             End With
         Catch ex As Exception
-            myMapControl.RaiseMapException(Me, ex)
+            If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
         End Try
     End Sub
 
@@ -484,7 +484,7 @@ Partial Public NotInheritable Class LayerTree
                 .SelectedNode = myDragNode
             End With
         Catch ex As Exception
-            myMapControl.RaiseMapException(Me, ex)
+            If Not (myMapControl Is Nothing) Then myMapControl.RaiseMapException(Me, ex)
         End Try
     End Sub
 
