@@ -1467,10 +1467,11 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
     End Sub
     ' WMS CallBack
     Private Sub WMSCallBack(ByVal ar As System.IAsyncResult)
-        ' The response arrives on a pool thread; the canvas and events are handled on the UI thread.
-        If Me.InvokeRequired Then Me.BeginInvoke(New AsyncCallback(AddressOf WMSCallBack), ar) : Return
         Dim url As String = ""
         Try
+            ' The response arrives on a pool thread; the canvas and events are handled on the UI
+            ' thread.
+            If Me.InvokeRequired Then Me.BeginInvoke(New AsyncCallback(AddressOf WMSCallBack), ar) : Return
             If ar.IsCompleted Then
                 With Me.myWMSRequest
                     url = .url

@@ -200,8 +200,8 @@ Public Class ImportDialog
 
     ''' <summary>
     ''' Empty or unparsable text in the box itself makes Double.Parse throw, and the Catch cancels;
-    ''' an empty partner box is not compared. Double.Parse follows the current culture. For example, Xmin 10 with Xmax 5 cancels, and Xmin
-    ''' 10 with Xmax 20 passes.
+    ''' an empty partner box is not compared. Double.Parse follows the current culture. For
+    ''' example, Xmin 10 with Xmax 5 cancels, and Xmin 10 with Xmax 20 passes.
     ''' </summary>
     Private Sub TextXmin_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextXmin.Validating
         Try
