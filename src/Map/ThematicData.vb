@@ -57,7 +57,7 @@ Namespace Map
             Com = Nothing
         End Sub
 
-        Private Sub Dispose2() Implements IDisposable.Dispose
+        Private Sub System_IDisposable_Dispose() Implements IDisposable.Dispose
             Me.Dispose()
         End Sub
 
@@ -376,7 +376,7 @@ Namespace Map
                 ' also keeps two equal infinities away from the subtraction, where infinity minus
                 ' infinity is NaN. A NaN minimum makes Math.Sign throw ArithmeticException.
                 If d.Minimum = Minimum Then Return 0
-                Dim sign As Double = Minimum - DirectCast(obj, ThematicData.DataRange).Minimum
+                Dim sign As Double = Minimum - d.Minimum
                 If sign = 0 Then Return 0
                 Return Math.Sign(sign)
             End Function
