@@ -4,13 +4,8 @@ Imports DraberioMapLibrary3
 
 Namespace DraberioMap3
 
-    Public Interface _CMap
-        ReadOnly Property Display As CDisplay
-    End Interface
-
     Partial Public Class CMap
-        Implements _CMap
-        Public ReadOnly Property Display As New CDisplay Implements _CMap.Display
+        Public ReadOnly Property Display As New CDisplay
         Public ReadOnly Property Layers As CLayers
         Public ReadOnly Property Selections As New CSelections
         Public ReadOnly Property Legends As New CLegends

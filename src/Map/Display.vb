@@ -19,7 +19,7 @@ Public NotInheritable Class Display : Implements IDisposable
     Try
       myControl = ctrl
       myRectangle = ctrl.DisplayRectangle
-      Com = CType(ctrl.Com, DraberioMap3._CMap).Display
+      Com = ctrl.Com.Display
       ' Both DPI values stay 96 until CreateGraphics reads them from a real Graphics object.
       myDpiX = 96 : myDpiY = 96
     Catch ex As Exception
@@ -169,10 +169,9 @@ Public NotInheritable Class Display : Implements IDisposable
         With myControl.Com.Display.ZoomExtent
           Dim xCenter As Double = (.xMin + .xMax) / 2
           Dim yCenter As Double = (.yMin + .yMax) / 2
-          ' Despite their names, these two values hold half-widths, not minimum coordinates.
-          Dim xMin As Double = scl * (.xMax - .xMin) / 2
-          Dim yMin As Double = scl * (.yMax - .yMin) / 2
-          SetDisplayExtent(xCenter - xMin, yCenter - yMin, xCenter + xMin, yCenter + yMin)
+          Dim halfWidth As Double = scl * (.xMax - .xMin) / 2
+          Dim halfHeight As Double = scl * (.yMax - .yMin) / 2
+          SetDisplayExtent(xCenter - halfWidth, yCenter - halfHeight, xCenter + halfWidth, yCenter + halfHeight)
         End With
       Catch ex As Exception : myControl.RaiseMapException(Me, ex)
       End Try
@@ -390,16 +389,16 @@ Public NotInheritable Class Display : Implements IDisposable
   Public Function GeoDistance(ByVal lon1 As Double, ByVal lat1 As Double, ByVal lon2 As Double, ByVal lat2 As Double) As Double
     '<summary>Great circle distance between 2 points (in meters) on the sphere.</summary>
     Try
-      ' Haversine formula. radi is the diameter, so the result is 2R * asin(sqrt(h)). Min(1, ...)
-      ' keeps rounding from passing a value above 1 to Asin, which would give NaN. Example: 1
-      ' degree along the equator gives 6377000 * 0.01745, about 111300 m.
-      Const radi As Double = 6377 * 2000 'sphere radius * 2 in meters
-      Const pi As Double = 0.0174532925199433
+      ' Haversine formula: the result is 2R * asin(sqrt(h)). Min(1, ...) keeps rounding from
+      ' passing a value above 1 to Asin, which would give NaN. Example: 1 degree along the
+      ' equator gives 6377000 * 0.01745, about 111300 m.
+      Const diameter As Double = 6377 * 2000 'sphere radius * 2 in meters
+      Const radPerDegree As Double = 0.0174532925199433
       Dim x, y As Double
       y = lat2 - lat1
       x = lon2 - lon1
-      Return radi * Math.Asin(Math.Min(1, Math.Sqrt(Math.Pow(Math.Sin(pi * y / 2), 2) + _
-      Math.Cos(pi * lat1) * Math.Cos(pi * lat2) * Math.Pow(Math.Sin(pi * x / 2), 2))))
+      Return diameter * Math.Asin(Math.Min(1, Math.Sqrt(Math.Pow(Math.Sin(radPerDegree * y / 2), 2) + _
+      Math.Cos(radPerDegree * lat1) * Math.Cos(radPerDegree * lat2) * Math.Pow(Math.Sin(radPerDegree * x / 2), 2))))
     Catch ex As Exception
       If myControl IsNot Nothing Then
         myControl.RaiseMapException(Me, ex)
