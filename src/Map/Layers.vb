@@ -443,8 +443,7 @@ Public NotInheritable Class Layer
             ' Without a layer this returns Nothing.
             If Com Is Nothing = False Then
                 With Com.FullExtent
-                    Dim tmp As Extent = New Extent(.xMin, .yMin, .xMax, .yMax)
-                    Return tmp
+                    Return New Extent(.xMin, .yMin, .xMax, .yMax)
                 End With
             End If
         End Get

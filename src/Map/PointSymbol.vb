@@ -120,9 +120,8 @@ Public NotInheritable Class PointSymbol
             Font = Utility.GetFont(CType(mySymbol.Font, IFont), GraphicsUnit.Pixel)
         End Get
         Set(ByVal Value As Font)
-            Dim f As System.Drawing.Font = Value
             Dim sf As IFont = CType(mySymbol.Font, IFont)
-            Utility.SetFont(f, sf)
+            Utility.SetFont(Value, sf)
         End Set
     End Property
 

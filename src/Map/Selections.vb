@@ -252,8 +252,7 @@ Public NotInheritable Class Selection
             ' Copied into a new Extent on every call, so changing it does not affect the
             ' selection.
             Dim c As DraberioMapLibrary3.CExtent = Com.FullExtent
-            Dim e As New Extent(c.xMin, c.yMin, c.xMax, c.yMax)
-            Return e
+            Return New Extent(c.xMin, c.yMin, c.xMax, c.yMax)
         End Get
     End Property
 

@@ -45,9 +45,8 @@ Public NotInheritable Class TextLabel
             Font = Utility.GetFont(CType(myLabel.Font, IFont), GraphicsUnit.Pixel)
         End Get
         Set(ByVal Value As Font)
-            Dim f As System.Drawing.Font = Value
             Dim sf As IFont = CType(myLabel.Font, IFont)
-            Utility.SetFont(f, sf)
+            Utility.SetFont(Value, sf)
         End Set
     End Property
 
@@ -135,7 +134,6 @@ Public NotInheritable Class TextLabel
     ''' <remarks></remarks>
     Public Property Parameter() As Integer
         Get
-            Dim tmp As Integer = 0
             Try
                 ' In VB, comparing a string with Nothing via = is also true for "", and the getter
                 ' writes "" back into Tag as a side effect.
@@ -148,7 +146,7 @@ Public NotInheritable Class TextLabel
                 Return Integer.Parse(Values(0))
             Catch
             End Try
-            Return tmp
+            Return 0
         End Get
         Set(ByVal Value As Integer)
             If myLabel.Tag = Nothing Then
@@ -229,8 +227,7 @@ Public NotInheritable Class TextLabel
 
         Public Property Style() As BorderStyles
             Get
-                Dim tmp As BorderStyles = myBorder.Style
-                Return tmp
+                Return myBorder.Style
             End Get
             Set(ByVal Value As BorderStyles)
                 myBorder.Style = Value
