@@ -1236,7 +1236,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             Dim dblHeight As Double
             Dim dblWidth As Double
             Dim PosX As Double
-            Dim Pos As Double
+            Dim PosY As Double
             Dim FocusMap As PointD
             Dim FocusNew As PointD
             Try
@@ -1263,16 +1263,16 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                     dblWidth = dblWidth * dblZoomFactor / 2
                     dblHeight = dblHeight * dblZoomFactor / 2
                     PosX = (.ZoomExtent.xMin + .ZoomExtent.xMax) / 2
-                    Pos = (.ZoomExtent.yMin + .ZoomExtent.yMax) / 2
-                    myDisplay.SetDisplayExtent(PosX - dblWidth, Pos - dblHeight, PosX + dblWidth, Pos + dblHeight)
+                    PosY = (.ZoomExtent.yMin + .ZoomExtent.yMax) / 2
+                    myDisplay.SetDisplayExtent(PosX - dblWidth, PosY - dblHeight, PosX + dblWidth, PosY + dblHeight)
                     myDisplay.ScaleCheck()
                     ' The map point under the cursor is read before and after the zoom, and
                     ' the extent is shifted by the difference. The spot under the mouse
                     ' therefore stays put instead of the zoom pulling toward the centre.
                     FocusNew = Me.PointToMap(New Point(e.X, e.Y))
                     PosX = FocusMap.X - FocusNew.X
-                    Pos = FocusMap.Y - FocusNew.Y
-                    myDisplay.SetDisplayExtent(myDisplay.DisplayExtent.XMin + PosX, myDisplay.DisplayExtent.YMin + Pos, myDisplay.DisplayExtent.XMax + PosX, myDisplay.DisplayExtent.YMax + Pos)
+                    PosY = FocusMap.Y - FocusNew.Y
+                    myDisplay.SetDisplayExtent(myDisplay.DisplayExtent.XMin + PosX, myDisplay.DisplayExtent.YMin + PosY, myDisplay.DisplayExtent.XMax + PosX, myDisplay.DisplayExtent.YMax + PosY)
                     Dim c As Control
                     For Each c In myCanvas.Controls
                         c.Hide()
@@ -1316,7 +1316,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
         Dim StepX As Double
         Dim StepY As Double
         Dim PosX As Double
-        Dim Pos As Double
+        Dim PosY As Double
         Dim b As Boolean = MyBase.ProcessCmdKey(msg, keyData)
         If Me.DesignMode Then Exit Function
         If Com Is Nothing Then Exit Function
@@ -1324,7 +1324,7 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
             With Me.myDisplay
                 rExtent = .DisplayExtent
                 PosX = (rExtent.XMin + rExtent.XMax) / 2
-                Pos = (rExtent.YMin + rExtent.YMax) / 2
+                PosY = (rExtent.YMin + rExtent.YMax) / 2
                 dblWidth = Com.ZoomExtent.xMax - Com.ZoomExtent.xMin
                 dblHeight = Com.ZoomExtent.yMax - Com.ZoomExtent.yMin
                 ' Arrow keys pan by 1/20 of the visible extent, which is 5% per press.
@@ -1347,12 +1347,12 @@ ToolboxItem(True), ToolboxBitmap(GetType(MapControl), "MapControl.bmp")> Partial
                 Case Keys.PageUp, Keys.Oemplus
                     ' PageUp and "+" show half the current zoom extent on each axis, zooming
                     ' in by two. PageDown and "-" double it.
-                    myDisplay.SetDisplayExtent(PosX - dblWidth / 4, Pos - dblHeight / 4, PosX + dblWidth / 4, Pos + dblHeight / 4)
+                    myDisplay.SetDisplayExtent(PosX - dblWidth / 4, PosY - dblHeight / 4, PosX + dblWidth / 4, PosY + dblHeight / 4)
                     myDisplay.ScaleCheck()
                     Me.Redraw()
                     Return True
                 Case Keys.PageDown, Keys.OemMinus
-                    myDisplay.SetDisplayExtent(PosX - dblWidth, Pos - dblHeight, PosX + dblWidth, Pos + dblHeight)
+                    myDisplay.SetDisplayExtent(PosX - dblWidth, PosY - dblHeight, PosX + dblWidth, PosY + dblHeight)
                     myDisplay.ScaleCheck()
                     Me.Redraw()
                     Return True

@@ -216,8 +216,8 @@ Public NotInheritable Class ScaleBar
         ' Non-positive scales draw nothing and return False.
         If MapScale <= 0 Then Return False
         Try
-            Dim Bg As Brush
-            Dim Wg As Brush
+            Dim BlackBrush As Brush
+            Dim WhiteBrush As Brush
             Dim DPI As Double
             Dim f As Integer
             Dim h As Integer
@@ -246,8 +246,8 @@ Public NotInheritable Class ScaleBar
             y = DestRect.Y
 
             p = New Pen(Color.Black)
-            Wg = Brushes.White
-            Bg = Brushes.Black
+            WhiteBrush = Brushes.White
+            BlackBrush = Brushes.Black
             ' Dots per metre are 39.3700787 inches per metre times the mean of horizontal and
             ' vertical DPI, so 96 DPI gives about 3,779.5.
             DPI = 39.3700787 * (g.DpiX + g.DpiY) / 2
@@ -255,7 +255,7 @@ Public NotInheritable Class ScaleBar
             k = MapScale / DPI / 1.4
             ' Ground length of the drawable width, leaving 5 px on each side.
             Width_SB = (w - 10) * k
-            o = 3
+            o = n
             m = (Width_SB) / o
             ' A width of 10 px or less makes m zero or negative. The logarithm is then not finite,
             ' the conversion to Integer throws, and the catch reports it.
@@ -274,7 +274,7 @@ Public NotInheritable Class ScaleBar
             ' Pixel width of one segment.
             bw = Math.Round(m / k)
             ' Shifts the bar right by half the unused width so the three segments are centred.
-            If o > 3 Then ix = Math.Round(ix + (o - n) * bw / 2)
+            If o > n Then ix = Math.Round(ix + (o - n) * bw / 2)
             sf = New StringFormat
             ' From 1,000 m on, labels switch to km. m is then a whole number because it has one
             ' significant digit.
@@ -292,18 +292,18 @@ Public NotInheritable Class ScaleBar
             ' overlap the "0".
             If (b.Width) < (0.9 * bw) Then
                 sf.Alignment = StringAlignment.Near
-                g.DrawString(s, Font, Bg, ix - 5, y, sf)
+                g.DrawString(s, Font, BlackBrush, ix - 5, y, sf)
             End If
 
             s = "0"
             sf.Alignment = StringAlignment.Center
             ' Zero sits at the end of the first segment. The left label marks the subdivided part
             ' before it, and the right label 2m marks the end of the bar.
-            g.DrawString(s, Font, Bg, ix + bw, y, sf)
+            g.DrawString(s, Font, BlackBrush, ix + bw, y, sf)
 
             s = (m * 2).ToString("#,###")
             sf.Alignment = StringAlignment.Far
-            g.DrawString(s, Font, Bg, ix + 3 * bw + 5, y, sf)
+            g.DrawString(s, Font, BlackBrush, ix + 3 * bw + 5, y, sf)
             b = g.MeasureString(s, Font)
 
             ' The unit goes between 0 and the right label only if that label is narrower than 75%
@@ -311,7 +311,7 @@ Public NotInheritable Class ScaleBar
             If (b.Width < (0.75 * bw)) Then
                 s = MU
                 sf.Alignment = StringAlignment.Center
-                g.DrawString(s, Font, Bg, ix + 2 * bw, y, sf)
+                g.DrawString(s, Font, BlackBrush, ix + 2 * bw, y, sf)
             End If
 
             ' The first segment is split into two half-width boxes. Every box has an upper and a
@@ -326,33 +326,33 @@ Public NotInheritable Class ScaleBar
             g.InterpolationMode = InterpolationMode.Default
             g.SmoothingMode = SmoothingMode.None
 
-            g.FillRectangle(Bg, ri)
+            g.FillRectangle(BlackBrush, ri)
             g.DrawRectangle(p, ri)
             ri.Y = ri.Y + hs
-            g.FillRectangle(Wg, ri)
+            g.FillRectangle(WhiteBrush, ri)
             g.DrawRectangle(p, ri)
             ri.X = ix + bw - bw \ 2
             ri.Y = iy
-            g.FillRectangle(Wg, ri)
+            g.FillRectangle(WhiteBrush, ri)
             g.DrawRectangle(p, ri)
             ri.Y = ri.Y + hs
-            g.FillRectangle(Bg, ri)
+            g.FillRectangle(BlackBrush, ri)
             g.DrawRectangle(p, ri)
             ri.X = ix + bw
             ri.Y = iy
             ri.Width = bw
-            g.FillRectangle(Bg, ri)
+            g.FillRectangle(BlackBrush, ri)
             g.DrawRectangle(p, ri)
             ri.Y = ri.Y + hs
-            g.FillRectangle(Wg, ri)
+            g.FillRectangle(WhiteBrush, ri)
             g.DrawRectangle(p, ri)
             ri.X = ix + 2 * bw
             ri.Y = iy
             ri.Width = bw
-            g.FillRectangle(Wg, ri)
+            g.FillRectangle(WhiteBrush, ri)
             g.DrawRectangle(p, ri)
             ri.Y = ri.Y + hs
-            g.FillRectangle(Bg, ri)
+            g.FillRectangle(BlackBrush, ri)
             g.DrawRectangle(p, ri)
             p.Dispose() : sf.Dispose()
             Return True
