@@ -260,7 +260,6 @@ Public Class DataNavigate
 
             Me.Enabled = True
 
-            Dim Visible As Boolean = (myData.TimeStepCount > 1)
             For Each but As ToolBarButton In ToolBar.Buttons
                 ' Navigation buttons work only when there is more than one time step.
                 but.Enabled = (myData.TimeStepCount > 1)
@@ -312,8 +311,6 @@ Public Class DataNavigate
 
     Private Sub ToolBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar.ButtonClick
 
-        Dim thLayer As Draberio.MapControl.Map.ThematicData = myData
-
         ' Dispatches on the Tag strings set in the designer, so a Tag and its case here must
         ' match.
         Select Case e.Button.Tag.ToString
@@ -332,8 +329,6 @@ Public Class DataNavigate
             Case "end"
                 LastStep()
         End Select
-
-        thLayer = Nothing
     End Sub
 
     Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick

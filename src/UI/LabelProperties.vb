@@ -42,8 +42,7 @@ Public NotInheritable Class LabelProperties
 				
 				ComboParameter.Items.Clear()
 				If (myLayer.Thematic.Data Is Nothing) Then
-                    Dim temp1() As String = {"<No Labels>", "By ID", "By Name"}
-                    ComboParameter.Items.AddRange(temp1)
+                    ComboParameter.Items.AddRange(New String() {"<No Labels>", "By ID", "By Name"})
 				Else
 					ComboParameter.Items.Add("<No Labels>")
 					ComboParameter.Items.AddRange(myLayer.Thematic.Data.Parameters)
@@ -218,34 +217,34 @@ Public NotInheritable Class LabelProperties
     End Sub
 
     Private Sub ColorBackground_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ColorBackground.Click
-        Dim colorRoot As New ColorDialog
-        colorRoot.Color = ColorBackground.BackColor
+        Dim colDlg As New ColorDialog
+        colDlg.Color = ColorBackground.BackColor
         ' Puts the current colour in the custom colour slots.
-        colorRoot.CustomColors = New Integer() {ColorTranslator.ToWin32(colorRoot.Color)}
-        If colorRoot.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
-            ColorBackground.BackColor = colorRoot.Color
+        colDlg.CustomColors = New Integer() {ColorTranslator.ToWin32(colDlg.Color)}
+        If colDlg.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
+            ColorBackground.BackColor = colDlg.Color
         End If
-        colorRoot.Dispose()
+        colDlg.Dispose()
     End Sub
 
     Private Sub ColorBorder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ColorBorder.Click
-        Dim colorRoot As New ColorDialog
-        colorRoot.Color = ColorBorder.BackColor
-        colorRoot.CustomColors = New Integer() {ColorTranslator.ToWin32(colorRoot.Color)}
-        If colorRoot.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
-            ColorBorder.BackColor = colorRoot.Color
+        Dim colDlg As New ColorDialog
+        colDlg.Color = ColorBorder.BackColor
+        colDlg.CustomColors = New Integer() {ColorTranslator.ToWin32(colDlg.Color)}
+        If colDlg.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
+            ColorBorder.BackColor = colDlg.Color
         End If
-        colorRoot.Dispose()
+        colDlg.Dispose()
     End Sub
 
     Private Sub ColorFont_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ColorFont.Click
-        Dim colorRoot As New ColorDialog
-        colorRoot.Color = ColorFont.BackColor
-        colorRoot.CustomColors = New Integer() {ColorTranslator.ToWin32(colorRoot.Color)}
-        If colorRoot.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
-            ColorFont.BackColor = colorRoot.Color
+        Dim colDlg As New ColorDialog
+        colDlg.Color = ColorFont.BackColor
+        colDlg.CustomColors = New Integer() {ColorTranslator.ToWin32(colDlg.Color)}
+        If colDlg.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
+            ColorFont.BackColor = colDlg.Color
         End If
-        colorRoot.Dispose()
+        colDlg.Dispose()
     End Sub
 
     Private Sub CheckOverlaps_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckOverlaps.CheckedChanged

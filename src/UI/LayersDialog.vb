@@ -155,12 +155,10 @@ Namespace UI
                             ' gives "c:\maps\roads.shp", the table "c:\maps\roads.dbf" and the
                             ' layer name "roads.shp".
                             Dim fileName As String = newOpenFileDialog.FileName.ToLower()
-                            Dim newLayer As Layer
-
                             If fileName.EndsWith(".shp") Then
-                                newLayer = myLayers.Add(fileName, fileName.Replace(".shp", ".dbf"), System.IO.Path.GetFileName(fileName))
+                                myLayers.Add(fileName, fileName.Replace(".shp", ".dbf"), System.IO.Path.GetFileName(fileName))
                             Else
-                                newLayer = myLayers.Add(fileName, System.IO.Path.GetFileName(fileName))
+                                myLayers.Add(fileName, System.IO.Path.GetFileName(fileName))
                             End If
                         End If
 

@@ -32,7 +32,6 @@ Namespace UI
 		Private Sub SetControls()
 			If myLayer Is Nothing Then Return
 			With myLayer.Thematic
-				Dim cr() As ThematicData.DataRange
 				If .Data.Maximum <> .Data.Minimum Then
 					TextMinimum.Text = .Data.Minimum.ToString
 					TextMaximum.Text = .Data.Maximum.ToString
@@ -49,8 +48,6 @@ Namespace UI
 					End If
 					ComboMethod.SelectedIndex = 1
 				End If
-
-				cr = .DataRanges
 
 				Select Case ComboMethod.SelectedIndex
 					Case 0
