@@ -446,9 +446,9 @@ Namespace UI
                         If Me.LayerTree.ShowIcons Then
                             ' The legend icon fills the image list size, drawn from offset (0,3).
                             ' For a 16-pixel-high list the symbol area is 14 by 12.
-                            Dim w As Integer = LayerTree.ImageList.ImageSize.Height
+                            Dim iconHeight As Integer = LayerTree.ImageList.ImageSize.Height
                             LayerTree.ImageList.Images(.ImageIndex) = _
-                            myLayer.LegendImage(LayerTree.ImageList.ImageSize, New Point(0, 3), New Size(w - 2, w - 4), LayerTree.TreeView.BackColor)
+                            myLayer.LegendImage(LayerTree.ImageList.ImageSize, New Point(0, 3), New Size(iconHeight - 2, iconHeight - 4), LayerTree.TreeView.BackColor)
                         End If
                     End With
                 End If

@@ -138,8 +138,7 @@ Partial Public NotInheritable Class LayerTree
                 If layerStr Is Nothing Then
                     Return Nothing
                 Else
-                    Dim layerName As String = layerStr
-                    Dim layerIdx As Integer = myLayers.IndexOfKey(layerName)
+                    Dim layerIdx As Integer = myLayers.IndexOfKey(layerStr)
 
                     If layerIdx < 0 Then
                         Return Nothing
@@ -262,14 +261,14 @@ Partial Public NotInheritable Class LayerTree
     Private Sub GetControls()
         If myLayers Is Nothing Then Exit Sub
 
-        ' New String(Count) holds Count + 1 entries. TR(j) becomes the key of the layer that
+        ' New String(Count) holds Count + 1 entries. nodeKeys(j) becomes the key of the layer that
         ' should sit at index j.
-        Dim TR() As String = New String(myLayers.Count) {}
+        Dim nodeKeys() As String = New String(myLayers.Count) {}
         Dim i As Integer = 0
         Dim k As Integer
 
         ' Nodes are read bottom to top, and group children last to first, mirroring the reversed
-        ' order SetControls uses. TR(0) is therefore the bottom node.
+        ' order SetControls uses. nodeKeys(0) is therefore the bottom node.
         For k = TreeView.Nodes.Count - 1 To 0 Step -1
             With TreeView.Nodes.Item(k)
                 If .Nodes.Count > 0 Then
@@ -277,31 +276,31 @@ Partial Public NotInheritable Class LayerTree
                     For m As Integer = n.Count - 1 To 0 Step -1
                         With n.Item(m)
                             If Not (.Tag Is Nothing) Then
-                                TR(i) = .Tag.ToString()
+                                nodeKeys(i) = .Tag.ToString()
                                 i = i + 1
                             End If
                         End With
                     Next
                 ElseIf Not (.Tag Is Nothing) Then
-                    TR(i) = .Tag.ToString()
+                    nodeKeys(i) = .Tag.ToString()
                     i = i + 1
                 End If
             End With
         Next
         With myLayers
             Dim j As Integer
-            ' After this pass layer j has key TR(j), for every key that still has a node.
+            ' After this pass layer j has key nodeKeys(j), for every key that still has a node.
             For j = 0 To .Count - 1
                 Dim jj As Integer
                 For jj = 0 To .Count - 1
-                    If myLayers(jj).Key = TR(j) AndAlso jj <> j Then myLayers.Move(jj, j)
+                    If myLayers(jj).Key = nodeKeys(j) AndAlso jj <> j Then myLayers.Move(jj, j)
                 Next jj
             Next j
-            ' A layer with no node in the tree gets Nothing in TR and is removed. Going downward
-            ' keeps the indices not yet visited valid.
+            ' A layer with no node in the tree gets Nothing in nodeKeys and is removed. Going
+            ' downward keeps the indices not yet visited valid.
             For j = .Count - 1 To 0 Step -1
                 myLayers(j).Com.RemoveStore()
-                If TR(j) Is Nothing Then .Remove(j)
+                If nodeKeys(j) Is Nothing Then .Remove(j)
             Next j
         End With
     End Sub
@@ -341,11 +340,11 @@ Partial Public NotInheritable Class LayerTree
                             ' The node is updated with the tree disabled so AfterCheck does not
                             ' react to the new Checked value.
                             TreeView.Enabled = False
-                            Dim icoy As Integer = Me.ImageList.ImageSize.Height
+                            Dim iconHeight As Integer = Me.ImageList.ImageSize.Height
                             With TreeView.SelectedNode
                                 .Checked = myLayers(I).Visible
                                 .Text = myLayers(I).Name
-                                If ShowIcons Then ImageList.Images(.ImageIndex) = myLayers(I).LegendImage(ImageList.ImageSize, New Point(0, 3), New Drawing.Size(icoy - 2, icoy - 4), TreeView.BackColor)
+                                If ShowIcons Then ImageList.Images(.ImageIndex) = myLayers(I).LegendImage(ImageList.ImageSize, New Point(0, 3), New Drawing.Size(iconHeight - 2, iconHeight - 4), TreeView.BackColor)
                             End With
                             TreeView.Enabled = True
                             RaiseEvent MapLayerChanged(Me, New ObjEventArgs(myLayers(I)))
@@ -438,7 +437,7 @@ Partial Public NotInheritable Class LayerTree
         Dim c, d As Integer
         Try
             With Me.TreeView
-                Dim Pos As TreeNode = .GetNodeAt(.PointToClient(New Point(e.X, e.Y)))
+                Dim targetNode As TreeNode = .GetNodeAt(.PointToClient(New Point(e.X, e.Y)))
                 i = 0
 
                 Dim vNode As TreeNode
@@ -446,7 +445,7 @@ Partial Public NotInheritable Class LayerTree
                     vNode = .Nodes(c)
                     ' A drop onto a top-level node puts the dragged node at that position, pushing
                     ' the target down. Commit then applies the new order to the layers.
-                    If vNode.Equals(Pos) Then
+                    If vNode.Equals(targetNode) Then
                         myDragNode.Remove()
                         ' A node dropped on a group of the same name becomes that group's first
                         ' child. Commit is not called in this case.
@@ -465,9 +464,9 @@ Partial Public NotInheritable Class LayerTree
                                 ' Only a single layer, not a whole group, can be dropped onto a
                                 ' group child. Inside its own group it keeps the group. Otherwise
                                 ' it goes to the top level at the group's position.
-                                If .Item(d).Equals(Pos) And Not myDragNode.Tag Is Nothing Then
+                                If .Item(d).Equals(targetNode) And Not myDragNode.Tag Is Nothing Then
                                     myDragNode.Remove()
-                                    If Pos.Parent.Text = myDragNode.Text Then
+                                    If targetNode.Parent.Text = myDragNode.Text Then
                                         .Insert(d, myDragNode)
                                     Else
                                         TreeView.Nodes.Insert(c, myDragNode)
@@ -494,11 +493,11 @@ Partial Public NotInheritable Class LayerTree
         If Not myDragNode Is Nothing Then
             With TreeView
                 If AutoCollapse And Me.myDragNode.IsExpanded Then Me.myDragNode.Collapse()
-                Dim CV As TreeNode = .GetNodeAt(.PointToClient(New Point(e.X, e.Y)))
+                Dim targetNode As TreeNode = .GetNodeAt(.PointToClient(New Point(e.X, e.Y)))
                 ' Making the neighbours visible scrolls the tree while dragging near its edges.
-                If Not CV Is Nothing AndAlso Not CV.PrevNode Is Nothing Then CV.PrevNode.EnsureVisible()
-                If Not CV Is Nothing Then CV.EnsureVisible()
-                If Not CV Is Nothing AndAlso Not CV.NextNode Is Nothing Then CV.NextNode.EnsureVisible()
+                If Not targetNode Is Nothing AndAlso Not targetNode.PrevNode Is Nothing Then targetNode.PrevNode.EnsureVisible()
+                If Not targetNode Is Nothing Then targetNode.EnsureVisible()
+                If Not targetNode Is Nothing AndAlso Not targetNode.NextNode Is Nothing Then targetNode.NextNode.EnsureVisible()
                 .SelectedNode = myDragNode
                 e.Effect = e.AllowedEffect
             End With
