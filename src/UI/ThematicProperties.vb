@@ -54,18 +54,17 @@ Public NotInheritable Class ThematicProperties
 
         'set grid data source from data ranges
         With myLayer.Thematic
-            Dim rangemin() As Map.ThematicData.DataRange = .DataRanges
+            Dim ranges() As Map.ThematicData.DataRange = .DataRanges
             Dim i As Integer
-            For i = 0 To rangemin.Length - 1
-                Dim j As Integer = i
+            For i = 0 To ranges.Length - 1
                 Dim row As DataRow = myRangeTable.NewRow
                 ' The color is kept as six hex digits with the alpha byte dropped. For example,
                 ' opaque red gives ToArgb FFFF0000, which is stored as "FF0000".
-                row(0) = rangemin(j).Color.ToArgb().ToString("X8").Substring(2)
-                row(1) = rangemin(j).ColorFixed
-                row(2) = rangemin(j).Minimum
-                row(3) = rangemin(j).Maximum
-                row(4) = rangemin(j).Label
+                row(0) = ranges(i).Color.ToArgb().ToString("X8").Substring(2)
+                row(1) = ranges(i).ColorFixed
+                row(2) = ranges(i).Minimum
+                row(3) = ranges(i).Maximum
+                row(4) = ranges(i).Label
                 myRangeTable.Rows.Add(row)
             Next
         End With
@@ -203,18 +202,18 @@ Public NotInheritable Class ThematicProperties
                 If j = 0 Then Exit Sub
                 ' Ranges are rebuilt in table row order. Display order is carried separately by
                 ' DataRangeOrder.
-                Dim rangemin(j - 1) As Map.ThematicData.DataRange
+                Dim ranges(j - 1) As Map.ThematicData.DataRange
                 For i = 0 To j - 1
-                    rangemin(i) = Nothing
+                    ranges(i) = Nothing
                     '-- this conversion back to Alpha!!!
-                    rangemin(i).Color = Drawing.Color.FromArgb(Integer.Parse("FF" & .Rows(i).Item(0).ToString, System.Globalization.NumberStyles.HexNumber))
-                    rangemin(i).ColorFixed = CBool(.Rows(i).Item(1))
-                    rangemin(i).Minimum = CDbl(.Rows(i).Item(2))
-                    rangemin(i).Maximum = CDbl(.Rows(i).Item(3))
-                    rangemin(i).Label = CStr(.Rows(i).Item(4))
+                    ranges(i).Color = Drawing.Color.FromArgb(Integer.Parse("FF" & .Rows(i).Item(0).ToString, System.Globalization.NumberStyles.HexNumber))
+                    ranges(i).ColorFixed = CBool(.Rows(i).Item(1))
+                    ranges(i).Minimum = CDbl(.Rows(i).Item(2))
+                    ranges(i).Maximum = CDbl(.Rows(i).Item(3))
+                    ranges(i).Label = CStr(.Rows(i).Item(4))
                 Next
                 ' An empty table exits above, so the layer never receives an empty range array.
-                myLayer.Thematic.DataRanges() = rangemin
+                myLayer.Thematic.DataRanges() = ranges
             End With
             If myOrder <> .DataRangeOrder Then
                 .DataRangeOrder = myOrder
