@@ -18,7 +18,7 @@ Partial Public NotInheritable Class ExportDialog
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ButtonFile As System.Windows.Forms.Button
     Friend WithEvents ButtonCancel As System.Windows.Forms.Button
     Friend WithEvents ButtonOK As System.Windows.Forms.Button
     Friend WithEvents ComboBoxFormat As System.Windows.Forms.ComboBox
@@ -42,7 +42,7 @@ Partial Public NotInheritable Class ExportDialog
         Me.TextBoxHeight = New System.Windows.Forms.TextBox()
         Me.TextBoxFile = New System.Windows.Forms.TextBox()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.ButtonFile = New System.Windows.Forms.Button()
         Me.ButtonCancel = New System.Windows.Forms.Button()
         Me.ButtonOK = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -129,14 +129,14 @@ Partial Public NotInheritable Class ExportDialog
         Me.Label5.TabIndex = 9
         Me.Label5.Text = "Export to File:"
         '
-        'Button1
+        'ButtonFile
         '
-        Me.Button1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button1.Location = New System.Drawing.Point(208, 144)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(24, 20)
-        Me.Button1.TabIndex = 10
-        Me.Button1.Text = "..."
+        Me.ButtonFile.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ButtonFile.Location = New System.Drawing.Point(208, 144)
+        Me.ButtonFile.Name = "ButtonFile"
+        Me.ButtonFile.Size = New System.Drawing.Size(24, 20)
+        Me.ButtonFile.TabIndex = 10
+        Me.ButtonFile.Text = "..."
         '
         'ButtonCancel
         '
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class ExportDialog
         Me.ClientSize = New System.Drawing.Size(248, 222)
         Me.Controls.Add(Me.ButtonCancel)
         Me.Controls.Add(Me.ButtonOK)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ButtonFile)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.TextBoxFile)
         Me.Controls.Add(Me.TextBoxHeight)

@@ -33,7 +33,7 @@ Public NotInheritable Class ExportDialog
     End Sub
 
 
-    Private Sub ButtonFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub ButtonFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFile.Click
         Dim DlgExport As New System.Windows.Forms.SaveFileDialog()
         ' Set the Filter String to be A|B|C|D... where 
         ' A, C, & E are the descriptions(User Friendly Name) of the file type to be shown to the User in the 
